@@ -1,0 +1,93 @@
+Imports System.IO
+Public Class clsDisk
+
+    'API-----------------
+    Private Declare Function GetDiskFreeSpaceEx Lib "kernel32" Alias "GetDiskFreeSpaceExA" (ByVal lpDirectoryName As String, ByRef lpFreeBytesAvailableToMe As Long, ByRef lpTotalNumberOfBytes As Long, ByRef lpTotalNumberOfFreeBytes As Long) As Integer
+
+    'LOCAL VARIABLES
+    Dim mLowLimit As Long
+    Dim mDiskName As String
+
+    Event DiskSpace_Low(ByVal currDiskSapce As String)
+    Event DiskSpace(ByVal currDiskSapce As String)
+
+    Public Property DiskLowLimit() As Long
+        Get
+            DiskLowLimit = mLowLimit
+        End Get
+        Set(ByVal value As Long)
+            mLowLimit = value
+        End Set
+    End Property
+
+    Public Property DiskName() As String
+        Get
+            DiskName = mDiskName
+        End Get
+        Set(ByVal value As String)
+            mDiskName = value
+        End Set
+    End Property
+
+    'Note:rtByteType -> 0: Mb, 1:Btye
+    Public Function GetFreeDiskSpace(Optional ByVal rtByteType As Integer = 0) As String
+        '0: Mb
+        '1: byte
+
+        Dim Freecount As Double
+
+        Dim bytLocal As Long
+        Dim bytTotal As Long
+        Dim FreeSpace As Long
+        Dim result As Integer
+
+        Dim freebyteStr As String
+        Dim rtStr As String = -1
+
+        ' Returns "-1" and raises DiskSpace(-1) when the folder is missing. Returns "-3" when the
+        ' API call fails.
+        If Not Directory.Exists(mDiskName) Then
+            RaiseEvent DiskSpace(-1)
+        Else
+
+            result = GetDiskFreeSpaceEx(DiskName, bytLocal, bytTotal, FreeSpace)
+            If result = 0 Then
+                rtStr = -3
+            Else
+                ' Integer division rounds down to whole megabytes. For example, 5,368,709,120 free
+                ' bytes gives 5120.
+                Freecount = (FreeSpace \ 1024) \ 1024
+
+                freebyteStr = Format(Freecount, "######,##")
+                RaiseEvent DiskSpace(Freecount)
+
+                ' A rtByteType other than 0 or 1 returns "-1" even though the space was read.
+                If rtByteType = 0 Then
+                    rtStr = freebyteStr
+                ElseIf rtByteType = 1 Then
+                    rtStr = FreeSpace
+                End If
+            End If
+            Return CStr(rtStr)
+        End If
+
+        Return rtStr
+
+    End Function
+
+    'Note:Return -> 0: no disk, 1: work normally
+    Public Function Check_Low_Space() As Integer
+        Dim rtStr As Integer = 0
+
+        Dim currDisckSpace As String = GetFreeDiskSpace()
+        ' The negative error codes "-1" and "-3" skip the low-space check and return 0.
+        If CLng(currDisckSpace) >= 0 Then
+            If CLng(currDisckSpace) <= mLowLimit Then
+                RaiseEvent DiskSpace_Low(currDisckSpace)
+            End If
+            rtStr = 1
+        End If
+
+        Return rtStr
+    End Function
+End Class
