@@ -87,9 +87,9 @@ Public Class Engine
     ''' AnOPCServer only lists servers and is released right away. ConnectedOPCServer holds the
     ''' live connection.
     ''' </summary>
-    Private WithEvents AnOPCServer As OPCServer
-    Private WithEvents ConnectedOPCServer As OPCServer
-    Private WithEvents ConnectedGroup As OPCGroup
+    Private WithEvents AnOPCServer As OPCAutomation.OPCServer
+    Private WithEvents ConnectedOPCServer As OPCAutomation.OPCServer
+    Private WithEvents ConnectedGroup As OPCAutomation.OPCGroup
 
 
     Public Sub New()

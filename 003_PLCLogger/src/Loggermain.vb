@@ -428,6 +428,17 @@ L0:
 
     End Sub
 
+    Private Sub Logger1_OPC_Item_DataChanged(ByVal TransactionID As Integer, ByVal NumItems As Integer, _
+                            ByVal ClientHandles As Array, ByVal ItemValues As Array, _
+                            ByVal Qualities As Array, ByVal TimeStamps As Array)
+        OPCDataDecode.ClientHND = ClientHandles
+        OPCDataDecode.OPCValue = ItemValues
+        OPCDataDecode.OPCQualities = Qualities
+        OPCDataDecode.OPCTimeStamps = TimeStamps
+        OPCDataDecode.NumOPCItem = NumItems
+        OPCDataDecode.TransferOPCData()
+    End Sub
+
     Public Sub OPCDataDecode_TransferData(ByVal numRet As Integer, ByVal mClientHnd() As Integer) Handles OPCDataDecode.OPCDataHandling_Transfer
 
     End Sub

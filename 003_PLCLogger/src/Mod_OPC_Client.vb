@@ -44,6 +44,11 @@ Module Mod_OPC_Client
     Public mCurrDiskSpace As String
     Public LicType As Integer = Nothing
 
+    Public Enum LICENSE_TYPE
+        Lite = 0
+        Professional = 1
+    End Enum
+
     ''' <summary>
     ''' A bound of 1 gives two elements, indices 0 and 1, in each of these tables.
     ''' </summary>

@@ -1,9 +1,6 @@
 Imports System.IO
 Public Class clsDisk
 
-    'API-----------------
-    Private Declare Function GetDiskFreeSpaceEx Lib "kernel32" Alias "GetDiskFreeSpaceExA" (ByVal lpDirectoryName As String, ByRef lpFreeBytesAvailableToMe As Long, ByRef lpTotalNumberOfBytes As Long, ByRef lpTotalNumberOfFreeBytes As Long) As Integer
-
     'LOCAL VARIABLES
     Dim mLowLimit As Long
     Dim mDiskName As String
@@ -36,8 +33,6 @@ Public Class clsDisk
 
         Dim Freecount As Double
 
-        Dim bytLocal As Long
-        Dim bytTotal As Long
         Dim FreeSpace As Long
         Dim result As Integer
 
@@ -45,12 +40,17 @@ Public Class clsDisk
         Dim rtStr As String = -1
 
         ' Returns "-1" and raises DiskSpace(-1) when the folder is missing. Returns "-3" when the
-        ' API call fails.
+        ' free space of the disk that holds the folder can't be read.
         If Not Directory.Exists(mDiskName) Then
             RaiseEvent DiskSpace(-1)
         Else
 
-            result = GetDiskFreeSpaceEx(DiskName, bytLocal, bytTotal, FreeSpace)
+            Try
+                FreeSpace = New DriveInfo(Path.GetFullPath(DiskName)).TotalFreeSpace
+                result = 1
+            Catch
+                result = 0
+            End Try
             If result = 0 Then
                 rtStr = -3
             Else

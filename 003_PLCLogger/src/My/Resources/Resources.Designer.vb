@@ -47,6 +47,16 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
+        Friend ReadOnly Property brarovia() As System.Drawing.Bitmap
+            Get
+                Dim obj As Object = ResourceManager.GetObject("brarovia", resourceCulture)
+                Return CType(obj,System.Drawing.Bitmap)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized resource of type System.Drawing.Bitmap.
+        '''</summary>
         Friend ReadOnly Property Config() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Config", resourceCulture)
