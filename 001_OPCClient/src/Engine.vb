@@ -72,7 +72,7 @@ err_Getsvr:
         ' mOPCItemCount is the next free slot, so after three Add_OPC_Item calls it is 4 and 3
         ' items are registered.
         ConnectedGroup.OPCItems.AddItems(mOPCItemCount - 1, OPCItemID, ClientHnd, ItemServerHnd, AddItemServerErrors)
-        Check_OPCItem_Add(mOPCItemCount - 1, AddItemServerErrors, AddItem_success)
+        Check_OPCItem_Add(mOPCItemCount - 1, ItemServerHnd, AddItem_success)
         ' True here means at least one item reported a nonzero error.
         If AddItem_success = True Then
             RaiseEvent OPC_Item_Add_Error(AddItemServerErrors)

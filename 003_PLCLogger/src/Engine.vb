@@ -134,7 +134,7 @@ Error1:
 
         ' Failures of single items do not abort. The call still returns 1 and reports them
         ' through OPC_Item_Add_Error.
-        Check_OPCItem_Add(mOPCItemCount - 1, AddItemServerErrors, OPC_Item_Error)
+        Check_OPCItem_Add(mOPCItemCount - 1, ItemServerHnd, OPC_Item_Error)
         If OPC_Item_Error = True Then
             RaiseEvent OPC_Item_Add_Error(AddItemServerErrors)
             OPC_Item_Error = False
