@@ -19,6 +19,44 @@ Public Module App
         Environment.SetEnvironmentVariable("OPC_SIM_DIR", SimFolder)
     End Sub
 
+    ''' <summary>Rewrites the server's items at once, so that the stand-in never reads half a file.</summary>
+    Public Sub SimValues(ByVal progID As String, ByVal ParamArray items() As String)
+        Dim file As String = Path.Combine(SimFolder, progID & ".txt")
+        IO.File.WriteAllLines(file & ".new", items)
+        IO.File.Delete(file)
+        IO.File.Move(file & ".new", file)
+    End Sub
+
+    ''' <summary>Ten items, Line1.T1 to Line1.T10, all of the given value.</summary>
+    Public Function TenTags(ByVal value As Integer) As String()
+        Return Enumerable.Range(1, 10).Select(Function(i) "Line1.T" & i & "=" & value).ToArray()
+    End Function
+
+    ''' <summary>Writes a project file for the server Sim.Server.1 as the tag browser's Apply does.</summary>
+    Public Function Project(ByVal name As String, ByVal ParamArray tags() As String) As String
+        Directory.CreateDirectory(InFolder("projects"))
+        Dim file As String = Path.Combine(InFolder("projects"), name)
+        IO.File.Delete(file)
+        Dim xml As New XML_engine(file)
+        xml.Create_XML()
+        xml.Insert_OPCServer("Sim.Server.1", "", "True")
+        xml.Insert_OPCGroup("Group1", "100", "True", "", "0")
+        xml.Insert_OPCTag(tags)
+        Return file
+    End Function
+
+    ''' <summary>Opens the project through File, Open, answering whether to start logging.</summary>
+    Public Sub Open(ByVal main As Loggermain, ByVal file As String, ByVal startNow As Boolean)
+        UI.AnswerFileDialog(main.diaOpen, file)
+        UI.Answers.Enqueue(If(startNow, DialogResult.Yes, DialogResult.No))
+        main.mnuLoad.PerformClick()
+    End Sub
+
+    ''' <summary>The data rows of the CSV files, oldest file first.</summary>
+    Public Function CsvRows() As List(Of String())
+        Return Directory.GetFiles(InFolder("CSVLog")).OrderBy(Function(f) f).Select(Function(f) IO.File.ReadAllLines(f).Skip(1).ToArray()).ToList()
+    End Function
+
     ''' <summary>
     ''' Clears what earlier runs left beside the program and starts a new main window; with a
     ''' configuration it first writes plcinit.xml as the configuration panel's Apply does.
