@@ -33,9 +33,8 @@ Public Module App
     End Function
 
     ''' <summary>Writes a project file for the server Sim.Server.1 as the tag browser's Apply does.</summary>
-    Public Function Project(ByVal name As String, ByVal ParamArray tags() As String) As String
-        Directory.CreateDirectory(InFolder("projects"))
-        Dim file As String = Path.Combine(InFolder("projects"), name)
+    Public Function Project(ByVal file As String, ByVal ParamArray tags() As String) As String
+        Directory.CreateDirectory(Path.GetDirectoryName(file))
         IO.File.Delete(file)
         Dim xml As New XML_engine(file)
         xml.Create_XML()
@@ -65,7 +64,7 @@ Public Module App
         For Each name As String In {"plcinit.xml", "ProTemp.xml"}
             File.Delete(InFolder(name))
         Next
-        For Each name As String In {"CSVLog", "SQLLog", "projects", "opcsim"}
+        For Each name As String In {"CSVLog", "SQLLog", "projects", "Projects", "opcsim"}
             If Directory.Exists(InFolder(name)) Then Directory.Delete(InFolder(name), True)
         Next
         If configured Then

@@ -5,9 +5,20 @@ Imports PLC_Logger
 Public Class PLCLoggerTests
     Implements IDisposable
 
-    ''' <summary>Closes the main window while the display is there, taking its tray icon away.</summary>
+    ''' <summary>
+    ''' Stops logging, and closes the main window while the display is there, with the tray icons
+    ''' that each balloon leaves behind; Mono keeps their windows open until they are disposed.
+    ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
-        UI.Run(Sub() PLC_Logger.My.MyProject.Forms.Loggermain = Nothing)
+        UI.Run(Sub()
+                   If PLC_Logger.My.MyProject.Forms.Loggermain.mnuStop.Enabled Then PLC_Logger.My.MyProject.Forms.Loggermain.mnuStop.PerformClick()
+                   PLC_Logger.My.MyProject.Forms.Loggermain = Nothing
+                   Dim hwnd As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.Hwnd")
+                   Dim windows As ICollection = CType(hwnd.GetField("windows", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).GetValue(Nothing), Hashtable).Values
+                   For Each window As Control In windows.Cast(Of Object)().ToList().Select(Function(w) Control.FromHandle(CType(hwnd.GetProperty("Handle").GetValue(w), IntPtr))).Where(Function(c) c IsNot Nothing AndAlso c.GetType().Name = "NotifyIconWindow").ToList()
+                       CType(window.GetType().GetField("owner", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(window), NotifyIcon).Dispose()
+                   Next
+               End Sub)
     End Sub
 
     <Fact>
@@ -127,6 +138,138 @@ Public Class PLCLoggerTests
                    Assert.Contains("<Name>Line1.T9</Name>", project)
                    Assert.Equal("OPC Server(Connection(Name: Sim.Server.1,Node: ,Active: True),Group(Name: Group1,Update rate: 100 ms,Description: ,Active: True,Deadband: 0 %),OPC tag(" &
                                 "Line1.T1,Line1.T2,Line1.T3,Line1.T4,Line1.T5,Line1.T6,Line1.T7,Line1.T8,Line1.T9))", Tree(main.treeXML.Nodes))
+               End Sub)
+    End Sub
+
+    Private Shared ReadOnly TenTagNames As String() = Enumerable.Range(1, 10).Select(Function(i) "Line1.T" & i).ToArray()
+    ''' <summary>File, Open looks in the folder Projects, and Save As in projects.</summary>
+    Private Shared ReadOnly Project1 As String = Path.Combine(App.Folder, "Projects", "p1.xml")
+
+    <Fact>
+    Public Sub SaveAndSaveAsCopyTheAppliedProjectToTheProjectFile()
+        UI.Run(Sub()
+                   Dim main As Loggermain = App.Start()
+                   Dim applied As String = App.Project(App.InFolder("ProTemp.xml"), "Line1.T1")
+                   App.Open(main, App.Project(Project1, "Line1.T2"), startNow:=False)
+                   main.mnuSave.PerformClick()
+                   Assert.Equal(File.ReadAllText(applied), File.ReadAllText(Project1))
+
+                   Dim saveAs As String = App.InFolder("projects/p2.xml")
+                   UI.AnswerFileDialog(main.diaSave, saveAs)
+                   main.mnuSaveAs.PerformClick()
+                   Assert.Equal("p2.xml", Path.GetFileName(main.mCurrProject))
+                   Assert.Equal(File.ReadAllText(applied), File.ReadAllText(saveAs))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OpenShowsTheProjectAndOffersToStartButRefusesMoreTagsThanTheEditionAllows()
+        UI.Run(Sub()
+                   Dim main As Loggermain = App.Start()
+                   App.Open(main, App.Project(App.InFolder("Projects/big.xml"), TenTagNames.Concat({"Line1.T11"}).ToArray()), startNow:=False)
+                   Assert.StartsWith("This PLC Logger project can not be loaded due to total of OPC tag is more than 10 !", UI.Messages.Last())
+                   Assert.Equal("", main.mCurrProject)
+
+                   App.Open(main, App.Project(Project1, TenTagNames), startNow:=False)
+                   Assert.Equal("Start the datalogging now ?", UI.Messages.Last())
+                   Assert.Equal(Project1, main.mCurrProject)
+                   Assert.EndsWith("OPC tag(" & String.Join(",", TenTagNames) & "))", Tree(main.treeXML.Nodes))
+                   Assert.True(main.mnuStart.Enabled)
+                   Assert.Equal("Line1.T10", OPCTagConn(0).Name(9))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub EditingTheOpenProjectConnectsToItsServerAndOverwritesTheProjectFile()
+        UI.Run(Sub()
+                   Dim main As Loggermain = App.Start()
+                   App.SimServer("Sim.Server.1", App.TenTags(0))
+                   App.Open(main, App.Project(Project1, "Line1.T1", "Line1.T2", "Line1.T3"), startNow:=False)
+                   main.mnuTagBrowse.PerformClick()
+                   Dim view As PLCTag_view = PLC_Logger.My.MyProject.Forms.PLCTag_view
+                   Assert.True(UI.Pump(5, Function() view.lstAddTag.Items.Count = 3))
+                   Assert.Equal("PLC Logger Project Edit", view.Text)
+                   Assert.Equal("Line1", Tree(view.treeTag.Nodes))
+
+                   view.lstAddTag.SelectedIndex = 0
+                   view.cmdremove.PerformClick()
+                   UI.Answers.Enqueue(DialogResult.Yes)
+                   UI.Answers.Enqueue(DialogResult.No)
+                   view.cmdApply.PerformClick()
+                   Assert.Contains("Do you want to overwrite current PLC logger project now ?", UI.Messages)
+                   Dim project As String = File.ReadAllText(Project1)
+                   Assert.DoesNotContain("Line1.T1<", project)
+                   Assert.Contains("<Name>Line1.T3</Name>", project)
+               End Sub)
+    End Sub
+
+    ''' <summary>Opens a project of the ten tags and starts logging; the connection comes after the start delay.</summary>
+    Private Shared Function StartLogging(Optional ByVal main As Loggermain = Nothing) As Loggermain
+        If main Is Nothing Then main = App.Start()
+        App.SimServer("Sim.Server.1", App.TenTags(0))
+        App.Open(main, App.Project(Project1, TenTagNames), startNow:=True)
+        Assert.True(main.mnuStop.Enabled)
+        Assert.True(UI.Pump(15, Function() App.CsvRows().Sum(Function(rows) rows.Length) >= 10), "no rows logged")
+        Assert.Equal("PLC Logger - Sim.Server.1", main.Text)
+        Return main
+    End Function
+
+    ''' <summary>Changes every value once and waits long enough for the logger to see it.</summary>
+    Private Shared Function RowsAfterAChange(ByVal value As Integer) As Integer
+        App.SimValues("Sim.Server.1", App.TenTags(value))
+        UI.Pump(1)
+        Return App.CsvRows().Sum(Function(rows) rows.Length)
+    End Function
+
+    <Fact>
+    Public Sub LoggingWritesEachChangeToTheCsvFileAndTheTagValuesAndStartsANewFileAfterAbout150Rows()
+        UI.Run(Sub()
+                   Dim main As Loggermain = StartLogging()
+                   Assert.Matches("^""Line1\.T([1-9]|10)"",0,192,""[^""]+""$", App.CsvRows()(0)(0))
+                   Assert.Equal({"Line1.T1", "0", "192", "True"}, {OPCTagValue(1).Name, OPCTagValue(1).ItemValue, CStr(OPCTagValue(1).Qualities), CStr(OPCTagValue(1).Active)})
+
+                   Dim value As Integer = 0
+                   Assert.True(UI.Pump(20, Function()
+                                               value += 1
+                                               App.SimValues("Sim.Server.1", App.TenTags(value))
+                                               UI.Pump(0.15)
+                                               Return App.CsvRows().Count >= 2
+                                           End Function), "no second file")
+                   ' The first batch opens the file without being counted, as every later file's does.
+                   Assert.Equal(170, App.CsvRows()(0).Length)
+                   Assert.NotEqual("0", OPCTagValue(10).ItemValue)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub WhileLoggingTwoOrMoreCsvFilesAreExportedToTheSqlFolder()
+        UI.Run(Sub()
+                   Dim main As Loggermain = App.Start()
+                   For Each name As String In {"old1.csv", "old2.csv"}
+                       File.WriteAllText(App.InFolder("CSVLog/" & name), name)
+                       File.SetLastAccessTime(App.InFolder("CSVLog/" & name), Date.Now.AddMinutes(-1))
+                   Next
+                   StartLogging(main)
+                   Assert.True(UI.Pump(10, Function() File.Exists(App.InFolder("SQLLog/old1.csv")) And File.Exists(App.InFolder("SQLLog/old2.csv"))))
+                   Assert.False(File.Exists(App.InFolder("CSVLog/old1.csv")))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub StoppingReleasesTheServerAndTheProjectCanThenBeClosed()
+        UI.Run(Sub()
+                   Dim main As Loggermain = StartLogging()
+                   Assert.False(main.mnuCloseProj.Enabled)
+                   main.mnuStop.PerformClick()
+                   Assert.Equal("Stop the OPC datalogging ?", UI.Messages.Last())
+                   Dim stopped As Integer = RowsAfterAChange(1)
+                   Assert.Equal(stopped, RowsAfterAChange(2))
+
+                   main.mnuCloseProj.PerformClick()
+                   Assert.Equal("Close the PLC Logger project ?", UI.Messages.Last())
+                   Assert.Equal(0, main.treeXML.Nodes.Count)
+                   Assert.Equal("PLC Logger (Main)", main.Text)
+                   Assert.False(main.mnuStart.Enabled)
                End Sub)
     End Sub
 End Class

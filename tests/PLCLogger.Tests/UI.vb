@@ -60,7 +60,7 @@ Public Module UI
         Return until Is Nothing
     End Function
 
-    ''' <summary>The next time the dialog is shown, the path is typed into it and confirmed.</summary>
+    ''' <summary>The next time the dialog is shown, the file's name is typed into it and confirmed.</summary>
     Public Sub AnswerFileDialog(ByVal dialog As FileDialog, ByVal path As String)
         FileAnswers(dialog) = path
     End Sub
@@ -85,8 +85,10 @@ Public Module UI
         For Each answer As KeyValuePair(Of FileDialog, String) In FileAnswers.ToList()
             If CType(Field(answer.Key, "form"), Form).Visible Then
                 FileAnswers.Remove(answer.Key)
-                CType(Field(answer.Key, "fileNameComboBox"), ComboBox).Text = answer.Value
-                CType(Field(answer.Key, "openSaveButton"), Button).PerformClick()
+                Dim dialog As Form = CType(Field(answer.Key, "form"), Form)
+                CType(Field(answer.Key, "fileNameComboBox"), ComboBox).Text = Path.GetFileName(answer.Value)
+                ' Clicked after this tick, so that a message box the click shows is answered too.
+                dialog.BeginInvoke(New Action(AddressOf CType(Field(answer.Key, "openSaveButton"), Button).PerformClick))
             End If
         Next
     End Sub
