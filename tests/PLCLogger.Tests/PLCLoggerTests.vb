@@ -1,3 +1,4 @@
+Imports System.Threading
 Imports PLC_Logger
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
@@ -270,6 +271,115 @@ Public Class PLCLoggerTests
                    Assert.Equal(0, main.treeXML.Nodes.Count)
                    Assert.Equal("PLC Logger (Main)", main.Text)
                    Assert.False(main.mnuStart.Enabled)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DiskSpaceIsShownInTheStatusBarAndTheLowSpaceEventRaisedBelowTheLimit()
+        Dim disk As New clsDisk With {.DiskName = App.Folder, .DiskLowLimit = 10}
+        Dim events As New List(Of String)
+        AddHandler disk.DiskSpace, Sub(space As String) events.Add("space " & space)
+        AddHandler disk.DiskSpace_Low, Sub(space As String) events.Add("low " & space)
+        Dim freeMB As Long = CLng(disk.GetFreeDiskSpace())
+        Assert.InRange(CLng(disk.GetFreeDiskSpace(1)) \ 1024 \ 1024, freeMB - 100, freeMB + 100)
+        Assert.Equal(1, disk.Check_Low_Space())
+        Assert.DoesNotContain(events, Function(e) e.StartsWith("low"))
+        disk.DiskLowLimit = Long.MaxValue
+        Assert.Equal(1, disk.Check_Low_Space())
+        Assert.StartsWith("low ", events.Last())
+
+        disk.DiskName = Path.Combine(App.Folder, "missing")
+        Assert.Equal("-1", disk.GetFreeDiskSpace())
+        Assert.Equal("space -1", events.Last())
+        Assert.Equal(0, disk.Check_Low_Space())
+
+        UI.Run(Sub()
+                   Dim main As Loggermain = App.Start()
+                   Assert.True(UI.Pump(3, Function() main.st_Disk.Text.EndsWith(" MBytes.")))
+                   Dim shown As Long = CLng(main.st_Disk.Text.Split(" "c)(2))
+                   Assert.InRange(shown, freeMB - 100, freeMB + 100)
+                   Assert.Equal("Min. disk space required : " & Format(shown * 0.1, "#,#") & " MBytes.", main.st_MinDiskSpace.Text)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub VersionLicenceAndUpgradeWindowsShowTheLiteEditionAndRefuseBadCodes()
+        UI.Run(Sub()
+                   Dim main As Loggermain = App.Start()
+                   main.mnuSoftware.PerformClick()
+                   Dim version As frmVersion = PLC_Logger.My.MyProject.Forms.frmVersion
+                   Assert.Equal({"(Lite Edition)", "a free software.", "Total OPC tags: 10."}, {version.lblSoftEdition.Text, version.lblLicInfo2.Text, version.lblTagNo.Text})
+                   version.Close()
+
+                   main.mnuVersion.PerformClick()
+                   Assert.Equal(File.ReadAllText(App.InFolder("license.txt")), PLC_Logger.My.MyProject.Forms.frmLicAgree.txtLic.Text)
+                   PLC_Logger.My.MyProject.Forms.frmLicAgree.Close()
+
+                   main.mnuSerial.PerformClick()
+                   Dim upgrade As frmUpgrade = PLC_Logger.My.MyProject.Forms.frmUpgrade
+                   Dim licence As New SoftLic
+                   Assert.Matches("^\d+_[0-9A-F]{12}$", upgrade.lblIDCode.Text)
+                   Assert.Equal(licence.DiskSerialNumber() & "_" & licence.MB_SerialNumber(), upgrade.lblIDCode.Text)
+                   For Each code As String In {"", "abc", "1"}
+                       upgrade.txtUpgradeCode.Text = code
+                       upgrade.cmdUpgrade.PerformClick()
+                   Next
+                   Assert.Equal({"Please enter the upgrade code !", "Incorrect software upgrade code !", "Invalid software upgrade code !"}, UI.Messages.Skip(UI.Messages.Count - 3).Select(Function(m) m.Split(ChrW(13))(0)))
+                   Assert.Equal(CInt(LICENSE_TYPE.Lite), LicType)
+                   Assert.False(File.Exists(App.InFolder("PLCLic.licx")))
+                   upgrade.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ALicenceFileThatIsMissingNotANumberOrAWrongCodeGivesNoProfessionalEdition()
+        UI.Run(Sub()
+                   Dim main As Loggermain = App.Start()
+                   Dim file As String = App.InFolder("projects/test.licx")
+                   Assert.Equal(0, main.Verify_LicenseVersion(file))
+                   IO.File.WriteAllText(file, "abc")
+                   Assert.Equal(-2, main.Verify_LicenseVersion(file))
+                   IO.File.WriteAllText(file, "1")
+                   Assert.Equal(0, main.Verify_LicenseVersion(file))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub LinksOpenThroughTheDesktopOpener()
+        Dim stubs As String = Path.GetFullPath(Path.Combine(App.Folder, "../../../../../stubs/desktop"))
+        Dim opened As String = Path.Combine(Environment.CurrentDirectory, "opened-links.txt")
+        File.Delete(opened)
+        Environment.SetEnvironmentVariable("PATH", stubs & "/addresses:" & stubs & "/addresses2:" & Environment.GetEnvironmentVariable("PATH"))
+        UI.Run(Sub()
+                   Dim main As Loggermain = App.Start()
+                   main.mnuWebsite.PerformClick()
+                   main.mnuUpdates.PerformClick()
+                   main.mnuEmail.PerformClick()
+                   Assert.Empty(UI.Messages)
+               End Sub)
+        Thread.Sleep(500)
+        Assert.Equal({"http://brightline.example", "http://brightline.example/plclogger", "mailto:support@brightline.example"}, File.ReadAllLines(opened).OrderBy(Function(l) l))
+    End Sub
+
+    <Fact>
+    Public Sub ClosingHidesToTheTrayAndTheTrayBringsItBackButExitAsksFirst()
+        UI.Run(Sub()
+                   Dim main As Loggermain = App.Start()
+                   Assert.True(UI.Pump(3, Function() Not main.Visible And main.mnuShowMain.Enabled))
+                   GetType(NotifyIcon).GetMethod("OnMouseDoubleClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(main.nIcon, {New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)})
+                   Assert.True(main.Visible)
+                   Assert.True(UI.Pump(3, Function() Not main.mnuShowMain.Enabled))
+
+                   main.Close()
+                   Assert.False(main.IsDisposed)
+                   Assert.True(UI.Pump(3, Function() Not main.Visible And main.mnuShowMain.Enabled))
+                   main.mnuShowMain.PerformClick()
+                   Assert.True(main.Visible)
+
+                   UI.Answers.Enqueue(DialogResult.No)
+                   main.mnuExit.PerformClick()
+                   Assert.Equal("Do you want to terminate PLC Logger now  ?", UI.Messages.Last())
+                   Assert.True(main.Visible)
                End Sub)
     End Sub
 End Class
