@@ -351,11 +351,12 @@ L0:
 
         ' A new CSV file is opened when more than 150 records have been counted or the current
         ' file is gone. The batch that triggers a new file resets the count to 0 and is not
-        ' counted itself. With 10 items per event, the first file takes 16 batches (160 rows) and
-        ' later files take 17 (170 rows).
+        ' counted itself. With 10 items per event, such a file takes 17 batches (170 rows), and
+        ' the file that the first event after a start opens beside an existing one takes 16.
         If mLogCount > 150 Or (System.IO.File.Exists(mCurCSVFile) = False) Then
             mDBCreate = True
             mLogCount = 0
+            mLogStart = False
         ElseIf mLogStart = True Then
             mDBCreate = True
             mLogCount = NumItems
