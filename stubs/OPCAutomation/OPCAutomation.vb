@@ -3,9 +3,6 @@
 ' folder named by the environment variable OPC_SIM_DIR holds one file per server, <ProgID>.txt,
 ' one item a line, Branch.Sub.Leaf=value. Only the members that the project calls are here, and
 ' the arrays they hand out are indexed from 1, as OPC Automation's are.
-Imports System.IO
-Imports System.Runtime.InteropServices
-Imports System.Threading
 
 Public Interface IOPCAutoServer
     Function GetOPCServers(Optional ByVal Node As Object = Nothing) As Object

@@ -2,7 +2,6 @@
 ' with the members that SoftLic calls. The drives are this machine's. There are no drive letters
 ' here, so the root file system stands as the fixed drive "C"; its serial number, a number that
 ' stays the same for this machine, is taken from /etc/machine-id.
-Imports System.IO
 
 Public Enum DriveTypeConst
     UnknownType = 0

@@ -1,5 +1,3 @@
-Imports PLC_Logger
-
 ''' <summary>
 ''' The program as it starts from the tests' folder, which holds PLCLogger.exe and Exporter.exe, and
 ''' a folder of simulated OPC servers for the OPC stand-in.

@@ -1,7 +1,3 @@
-Imports System.Xml.Linq
-Imports System.Threading
-Imports Exporter
-
 Public Class ExporterTests
     Private ReadOnly Work As String = Path.Combine(Path.GetTempPath(), "exporter-" & Guid.NewGuid().ToString("N"))
 

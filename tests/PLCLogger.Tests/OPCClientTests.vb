@@ -1,9 +1,5 @@
-Imports System.Collections.Concurrent
-Imports System.Threading
-Imports OPCClient
-
 Public Class OPCClientTests
-    Private WithEvents OPC As New Engine
+    Private WithEvents OPC As New OPCClient.Engine
     Private ReadOnly Errors As New List(Of Integer)
     Private ReadOnly Events As New List(Of String)
     Private ReadOnly Changes As New BlockingCollection(Of String)

@@ -1,6 +1,3 @@
-Imports System.Threading
-Imports PLC_Logger
-
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Public Class PLCLoggerTests

@@ -1,7 +1,3 @@
-Imports System.Collections.Concurrent
-Imports System.Reflection
-Imports System.Threading
-
 ''' <summary>
 ''' Runs the tests' steps on one thread that owns every form, as the program's own thread does, and
 ''' answers the message boxes and file dialogs that the program shows, as its user would.
