@@ -186,7 +186,8 @@ Public Class OPCGroup
             Dim clientHandles As Array = OPCServer.OneBased(changed.Select(Function(i) i.ClientHandle).ToList())
             Dim itemValues As Array = OPCServer.OneBased(changed.Select(Function(i) CObj(i.Value)).ToList())
             Dim qualities As Array = OPCServer.OneBased(changed.Select(Function(i) 192).ToList())
-            Dim stamps As Array = OPCServer.OneBased(changed.Select(Function(i) Date.Now).ToList())
+            Dim readAt As Date = Date.Now
+            Dim stamps As Array = OPCServer.OneBased(changed.Select(Function(i) readAt).ToList())
             RaiseEvent DataChange(0, changed.Count, clientHandles, itemValues, qualities, stamps)
         Loop
     End Sub
