@@ -301,6 +301,7 @@ Error1:
     ''' <summary>
     ''' Order matters: items are removed while the group still exists, then groups, then the
     ''' connection, then the references. Returns 1 or -1 and never raises OPC_Error.
+    ''' Once freed, the tag queue starts again from slot 1.
     ''' </summary>
     Public Function Free_OPCServer_Resource() As Integer
         On Error GoTo Error1
@@ -318,6 +319,8 @@ Error1:
         ConnectedGroup = Nothing
 
         ConnectedOPCServer = Nothing
+
+        mOPCItemCount = 1
 
         Return 1
 Error1:

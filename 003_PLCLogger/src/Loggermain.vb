@@ -1068,12 +1068,12 @@ L0:
         Dim retSt As Integer
         Dim msgRes As MsgBoxResult
 
-        If Directory.Exists(Application.StartupPath & "\Projects") = False Then
-            Directory.CreateDirectory(Application.StartupPath & "\Projects")
+        If Directory.Exists(Application.StartupPath & "\projects") = False Then
+            Directory.CreateDirectory(Application.StartupPath & "\projects")
         End If
 
         diaOpen.Filter = "PLC Logger project|*.xml|All files|*.*"
-        diaOpen.InitialDirectory = Application.StartupPath & "\Projects"
+        diaOpen.InitialDirectory = Application.StartupPath & "\projects"
         diaOpen.Title = "Open PLC Logger project"
 
         mRet = diaOpen.ShowDialog()

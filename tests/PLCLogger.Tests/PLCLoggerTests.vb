@@ -140,8 +140,8 @@ Public Class PLCLoggerTests
     End Sub
 
     Private Shared ReadOnly TenTagNames As String() = Enumerable.Range(1, 10).Select(Function(i) "Line1.T" & i).ToArray()
-    ''' <summary>File, Open looks in the folder Projects, and Save As in projects.</summary>
-    Private Shared ReadOnly Project1 As String = Path.Combine(App.Folder, "Projects", "p1.xml")
+    ''' <summary>File, Open and Save As look in the folder projects; the tests type only the file name.</summary>
+    Private Shared ReadOnly Project1 As String = Path.Combine(App.Folder, "projects", "p1.xml")
 
     <Fact>
     Public Sub SaveAndSaveAsCopyTheAppliedProjectToTheProjectFile()
@@ -164,7 +164,7 @@ Public Class PLCLoggerTests
     Public Sub OpenShowsTheProjectAndOffersToStartButRefusesMoreTagsThanTheEditionAllows()
         UI.Run(Sub()
                    Dim main As Loggermain = App.Start()
-                   App.Open(main, App.Project(App.InFolder("Projects/big.xml"), TenTagNames.Concat({"Line1.T11"}).ToArray()), startNow:=False)
+                   App.Open(main, App.Project(App.InFolder("projects/big.xml"), TenTagNames.Concat({"Line1.T11"}).ToArray()), startNow:=False)
                    Assert.StartsWith("This PLC Logger project can not be loaded due to total of OPC tag is more than 10 !", UI.Messages.Last())
                    Assert.Equal("", main.mCurrProject)
 
@@ -268,6 +268,37 @@ Public Class PLCLoggerTests
                    Assert.Equal(0, main.treeXML.Nodes.Count)
                    Assert.Equal("PLC Logger (Main)", main.Text)
                    Assert.False(main.mnuStart.Enabled)
+               End Sub)
+    End Sub
+
+    ''' <summary>The rows of one tag with one value, over all the CSV files.</summary>
+    Private Shared Function RowsOf(ByVal tag As String, ByVal value As Integer) As Integer
+        Return App.CsvRows().SelectMany(Function(rows) rows).Count(Function(row) row.StartsWith("""" & tag & """," & value & ","))
+    End Function
+
+    <Fact>
+    Public Sub EachStartLogsEveryChangeOnceAndOnlyTheTagsOfTheProjectAsEdited()
+        UI.Run(Sub()
+                   Dim main As Loggermain = App.Start()
+                   App.SimServer("Sim.Server.1", App.TenTags(0))
+                   App.Open(main, App.Project(Project1, TenTagNames.Take(4).ToArray()), startNow:=True)
+                   For value As Integer = 1 To 3
+                       If value > 1 Then main.mnuStop.PerformClick()
+                       If value = 2 Then main.mnuStart.PerformClick()
+                       If value = 3 Then
+                           main.mnuTagBrowse.PerformClick()
+                           Dim view As PLCTag_view = PLC_Logger.My.MyProject.Forms.PLCTag_view
+                           Assert.True(UI.Pump(5, Function() view.lstAddTag.Items.Count = 4))
+                           view.lstAddTag.SelectedIndex = 0
+                           view.cmdremove.PerformClick()
+                           view.cmdApply.PerformClick()
+                           Assert.Equal("Do you want to start OPC datalogging now ?", UI.Messages.Last())
+                       End If
+                       App.SimValues("Sim.Server.1", App.TenTags(value))
+                       Assert.True(UI.Pump(15, Function() RowsOf("Line1.T4", value) > 0), "no rows logged")
+                       UI.Pump(1)
+                       Assert.Equal({If(value = 3, 0, 1), 1, 1, 1}, TenTagNames.Take(4).Select(Function(tag) RowsOf(tag, value)))
+                   Next
                End Sub)
     End Sub
 

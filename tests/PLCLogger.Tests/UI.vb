@@ -83,8 +83,10 @@ Public Module UI
                 FileAnswers.Remove(answer.Key)
                 Dim dialog As Form = CType(Field(answer.Key, "form"), Form)
                 CType(Field(answer.Key, "fileNameComboBox"), ComboBox).Text = Path.GetFileName(answer.Value)
-                ' Clicked after this tick, so that a message box the click shows is answered too.
-                dialog.BeginInvoke(New Action(AddressOf CType(Field(answer.Key, "openSaveButton"), Button).PerformClick))
+                ' A dialog that opens in another folder than the file's is cancelled. The click comes
+                ' after this tick, so that a message box it shows is answered too.
+                Dim button As String = If(answer.Key.InitialDirectory.Replace("\"c, "/"c) = Path.GetDirectoryName(answer.Value), "openSaveButton", "cancelButton")
+                dialog.BeginInvoke(New Action(AddressOf CType(Field(answer.Key, button), Button).PerformClick))
             End If
         Next
     End Sub
