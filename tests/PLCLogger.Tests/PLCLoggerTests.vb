@@ -177,15 +177,21 @@ Public Class PLCLoggerTests
                End Sub)
     End Sub
 
+    ''' <summary>Opens the tag browser on the open project and waits until it lists the project's tags.</summary>
+    Private Shared Function EditProject(ByVal main As Loggermain, ByVal tags As Integer) As PLCTag_view
+        main.mnuTagBrowse.PerformClick()
+        Dim view As PLCTag_view = PLC_Logger.My.MyProject.Forms.PLCTag_view
+        Assert.True(UI.Pump(5, Function() view.lstAddTag.Items.Count = tags))
+        Return view
+    End Function
+
     <Fact>
     Public Sub EditingTheOpenProjectConnectsToItsServerAndOverwritesTheProjectFile()
         UI.Run(Sub()
                    Dim main As Loggermain = App.Start()
                    App.SimServer("Sim.Server.1", App.TenTags(0))
                    App.Open(main, App.Project(Project1, "Line1.T1", "Line1.T2", "Line1.T3"), startNow:=False)
-                   main.mnuTagBrowse.PerformClick()
-                   Dim view As PLCTag_view = PLC_Logger.My.MyProject.Forms.PLCTag_view
-                   Assert.True(UI.Pump(5, Function() view.lstAddTag.Items.Count = 3))
+                   Dim view As PLCTag_view = EditProject(main, 3)
                    Assert.Equal("PLC Logger Project Edit", view.Text)
                    Assert.Equal("Line1", Tree(view.treeTag.Nodes))
 
@@ -286,9 +292,7 @@ Public Class PLCLoggerTests
                        If value > 1 Then main.mnuStop.PerformClick()
                        If value = 2 Then main.mnuStart.PerformClick()
                        If value = 3 Then
-                           main.mnuTagBrowse.PerformClick()
-                           Dim view As PLCTag_view = PLC_Logger.My.MyProject.Forms.PLCTag_view
-                           Assert.True(UI.Pump(5, Function() view.lstAddTag.Items.Count = 4))
+                           Dim view As PLCTag_view = EditProject(main, 4)
                            view.lstAddTag.SelectedIndex = 0
                            view.cmdremove.PerformClick()
                            view.cmdApply.PerformClick()
