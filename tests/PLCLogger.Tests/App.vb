@@ -49,9 +49,20 @@ Public Module App
         main.mnuLoad.PerformClick()
     End Sub
 
-    ''' <summary>The data rows of the CSV files, oldest file first.</summary>
+    ''' <summary>
+    ''' The data rows of the CSV files, oldest file first. The files are read past Mono's file
+    ''' sharing, which would refuse the read while the logger appends a record, and the record while
+    ''' the file is read; a record not yet ended by its line break is left out.
+    ''' </summary>
     Public Function CsvRows() As List(Of String())
-        Return Directory.GetFiles(InFolder("CSVLog")).OrderBy(Function(f) f).Select(Function(f) IO.File.ReadAllLines(f).Skip(1).ToArray()).ToList()
+        Return Directory.GetFiles(InFolder("CSVLog")).OrderBy(Function(f) f).Select(Function(f) DataRows(f)).ToList()
+    End Function
+
+    Private Function DataRows(ByVal file As String) As String()
+        Using reader As New StreamReader(New Mono.Unix.UnixFileInfo(file).OpenRead())
+            Dim lines() As String = reader.ReadToEnd().Split({vbCrLf}, StringSplitOptions.None)
+            Return lines.Skip(1).Take(lines.Length - 2).ToArray()
+        End Using
     End Function
 
     ''' <summary>
