@@ -30,17 +30,17 @@ Public Class Export_Engine
         End If
 
         If SourceFolder = "" Or DestFolder = "" Then
-            xmllog.Insert_LogHistory(Date.Today.ToString, "Source folder or destination folder parameter is empty.")
+            xmllog.Insert_LogHistory(Date.Now.ToString, "Source folder or destination folder parameter is empty.")
             Return Result
         End If
 
         If Not (Directory.Exists(SourceFolder)) Then
-            xmllog.Insert_LogHistory(Date.Today.ToString, "Source folder not found.")
+            xmllog.Insert_LogHistory(Date.Now.ToString, "Source folder not found.")
             Return Result
         End If
 
         If Not (Directory.Exists(DestFolder)) Then
-            xmllog.Insert_LogHistory(Date.Today.ToString, "Destination folder not found.")
+            xmllog.Insert_LogHistory(Date.Now.ToString, "Destination folder not found.")
             Directory.CreateDirectory(DestFolder)
         End If
 
@@ -53,12 +53,12 @@ Public Class Export_Engine
         Console.WriteLine("Start exporting the files...")
         ' GetFiles lists only top-level files, so subfolders are neither moved nor searched.
         For Each file_name In Directory.GetFiles(SourceFolder)
+            ' ExceptFile must be the full path as GetFiles returns it, and case is ignored.
+            If (file_name.ToLower = ExceptFile.ToLower) And (ExceptFile <> "") Then
+                Continue For
+            End If
             'Check file date
             If Delay > 0 Then
-                ' ExceptFile must be the full path as GetFiles returns it, and case is ignored.
-                If (file_name.ToLower = ExceptFile.ToLower) And (ExceptFile <> "") Then
-                    Continue For
-                End If
                 file_date = Get_FileInfo(file_name.ToString)
                 If IsDate(file_date) Then
                     ' With a Delay of 60, a file last accessed 30 seconds ago stays for a later
@@ -72,25 +72,25 @@ Public Class Export_Engine
 
             End If
 
-            ' Replace swaps the folder text, so "C:\in\a.csv" with "C:\in" and "D:\out" becomes
+            ' The leading folder text is swapped, so "C:\in\a.csv" with "C:\in" and "D:\out" becomes
             ' "D:\out\a.csv".
-            NewPath = file_name.Replace(SourceFolder, DestFolder).ToString
+            NewPath = DestFolder & file_name.Substring(SourceFolder.Length)
 
             ' File.Move fails when the target exists, so the old copy is deleted first.
             If File.Exists(NewPath) Then
                 File.Delete(NewPath)
-                xmllog.Insert_LogHistory(Date.Today.ToString, "Delete file: " & NewPath)
+                xmllog.Insert_LogHistory(Date.Now.ToString, "Delete file: " & NewPath)
             End If
 
             File.Move(file_name, NewPath)
-            xmllog.Insert_LogHistory(Date.Today.ToString, "Move file: " & NewPath)
+            xmllog.Insert_LogHistory(Date.Now.ToString, "Move file: " & NewPath)
         Next
 
         Result = 1
         xmllog = Nothing
         Return Result
 Err_handle:
-        xmllog.Insert_LogHistory(Date.Today.ToString, "Error occured while exporting file.")
+        xmllog.Insert_LogHistory(Date.Now.ToString, "Error occured while exporting file.")
         xmllog = Nothing
         Return -1
     End Function

@@ -25,7 +25,7 @@ Module Mod_Exporter
         ' same product name is running.
         If ((AppCheck = 1) Or (AppCheck = -1)) Then
             Console.WriteLine("Warning: Duplicate program instance found !")
-            xmllog.Insert_LogHistory(Date.Today.ToString, "Duplicate program")
+            xmllog.Insert_LogHistory(Date.Now.ToString, "Duplicate program")
             Exit Sub
         End If
 
@@ -33,7 +33,7 @@ Module Mod_Exporter
         ' in seconds.
         If (UBound(arg) < 3) Then
             Console.WriteLine("Warning: Please enter argument data !")
-            xmllog.Insert_LogHistory(Date.Today.ToString, "No arguments found")
+            xmllog.Insert_LogHistory(Date.Now.ToString, "No arguments found")
             Exit Sub
         End If
 

@@ -53,7 +53,7 @@ Public Class XMLLog_engine
             If (xml_node.LocalName.ToLower = NodeRead.ToLower) And Not read_done Then
                 read_done = True
                 'retrieve the element value
-                ReDim ElementVal(xml_node.ChildNodes.Count)
+                ReDim ElementVal(xml_node.ChildNodes.Count - 1)
                 For No_Element = 0 To xml_node.ChildNodes.Count - 1
                     child_node = xml_node.ChildNodes.Item(No_Element)
                     ElementVal(No_Element) = child_node.InnerText

@@ -66,7 +66,7 @@ Public Class CSV_Engine
         Dim DiskState As Integer = 0
 
         If Not File.Exists(mCSVFile) Then
-            RaiseEvent Error_code(12, mCSVFolder)
+            RaiseEvent Error_code(12, mCSVFile)
         Else
             If Data_Saving(mNumItem, mClientHnd, mItemValue, mQualities, mTimeStamps) <> 1 Then
                 RaiseEvent Error_code(10, sngFile)
@@ -133,9 +133,9 @@ Public Class CSV_Engine
             End If
             'Move all files from Source to Destination
             For Each existFiles In Directory.GetFiles(SourceFolder)
-                ' Replace swaps every occurrence of the source path. For example, "C:\log\a.csv"
-                ' with source "C:\log" and destination "D:\bk" becomes "D:\bk\a.csv".
-                tmpName = existFiles.Replace(SourceFolder, DestFolder).ToString
+                ' The leading source path is swapped. For example, "C:\log\a.csv" with source
+                ' "C:\log" and destination "D:\bk" becomes "D:\bk\a.csv".
+                tmpName = DestFolder & existFiles.Substring(SourceFolder.Length)
 
                 ' File.Move throws when the target exists, so an older copy there is deleted
                 ' first.
@@ -214,6 +214,7 @@ err_hand:
 exitRec:
         Exit Function
 err_hand:
+        If Not mfile Is Nothing Then mfile.Close()
         InsertRecord = -1
     End Function
 

@@ -287,6 +287,12 @@ Error1:
         ' Subscribing makes the server push DataChange events to ConnectedGroup_DataChange.
         ConnectedGroup.IsSubscribed = True
 
+        GroupDetails(mGrpCounter).GrpActive = GroupActive
+        GroupDetails(mGrpCounter).GrpDeadBand = GroupDeadband
+        GroupDetails(mGrpCounter).GrpNotEmpty = True
+        GroupDetails(mGrpCounter).GrpName = GroupName
+        GroupDetails(mGrpCounter).GrpUpdateRate = GroupUpdateRate
+        GroupDetails(mGrpCounter).GrpRemark = GroupRemark
         If mGrpCounter < GROUP_TOTAL Then
             mGrpCounter += 1
         End If
@@ -310,7 +316,7 @@ Error1:
 
         mOPCConnect = False
 
-        ConnectedGroup.OPCItems.Remove(mOPCItemCount - 1, ItemServerHnd, AddItemServerErrors)
+        If Not ConnectedGroup Is Nothing Then ConnectedGroup.OPCItems.Remove(mOPCItemCount - 1, ItemServerHnd, AddItemServerErrors)
 
         ConnectedOPCServer.OPCGroups.RemoveAll()
 

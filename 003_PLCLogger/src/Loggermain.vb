@@ -239,10 +239,9 @@ L0:
         End If
 
 
-        ' The arguments are joined with single spaces and are not quoted; the folder text boxes
-        ' replace spaces with underscores.
+        ' Each argument is quoted, so a path with spaces or an empty file name stays one argument.
         ret = Invoke_App(Application.StartupPath & "\Exporter.exe", _
-                    mFolder & " " & mSQL_Folder & " " & mCurCSVFile & " 5", 2)
+                    """" & mFolder & """ """ & mSQL_Folder & """ """ & mCurCSVFile & """ 5", 2)
 
         If ret <> 1 Then
         End If
@@ -483,10 +482,10 @@ L0:
             Exit Sub
         End If
 
-        ' Remaining CSV files go to the exporter before the OPC objects are released. A failure
+        ' Finished CSV files go to the exporter before the OPC objects are released. A failure
         ' only shows a balloon, and shutdown continues.
         ret = Invoke_App(Application.StartupPath & "\Exporter.exe", _
-                mFolder & " " & mSQL_Folder & " " & mCurCSVFile & " 0", 2)
+                """" & mFolder & """ """ & mSQL_Folder & """ """ & mCurCSVFile & """ 0", 2)
 
         If ret <> 1 Then
             Show_TaskIcon_message(nIcon, "Unable to copy the OPC logging data to " & mSQL_Folder, 1, 10, _
@@ -804,6 +803,7 @@ L0:
         mCurrProject = Trim(mCurrProject)
 
         If mCurrProject = "-" Then
+            mCurrProject = ""
             Exit Sub
         End If
 
@@ -981,6 +981,7 @@ L0:
 
 
     Private Sub mnuSaveAs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSaveAs.Click
+        Dim mPrevProject As String = mCurrProject
         mCurrProject = Show_Save()
         If System.IO.File.Exists(Application.StartupPath & "\ProTemp.xml") = False Or _
                         mCurrProject = "" Then
@@ -991,10 +992,12 @@ L0:
         mCurrProject = Trim(mCurrProject)
 
         If mCurrProject = "-" Then
+            mCurrProject = mPrevProject
             Exit Sub
         End If
 
-        System.IO.File.Copy(Application.StartupPath & "\ProTemp.xml", mCurrProject)
+        ' The dialog has already asked before an existing file is replaced.
+        System.IO.File.Copy(Application.StartupPath & "\ProTemp.xml", mCurrProject, True)
     End Sub
 
     Private Function Show_Save() As String
@@ -1517,8 +1520,7 @@ L0:
             txtFolder.BackColor = Color.White
         End If
 
-        ' Setting Text fires TextChanged again; the second pass finds no spaces and stops. Spaces
-        ' would split the space-joined exporter arguments.
+        ' Setting Text fires TextChanged again; the second pass finds no spaces and stops.
         txtFolder.Text = mFolder.Replace(" ", "_")
     End Sub
 
@@ -1563,7 +1565,7 @@ L0:
         If mDiskMinActive = True Then
             mDiskSpace.Check_Low_Space()
 
-            If mLoggerRun = True And CLng(mCurrDiskSpace) <= (CLng(mCurrDiskSpace) * (0.1)) Then
+            If mLoggerRun = True And CLng(mCurrDiskSpace) <= mDiskMin Then
 
                 Start_record(False, 1)
 

@@ -321,6 +321,8 @@ M_Error:
 
 M_Error:
         mErrorCode = -1
+        mRemoveTagBusy = 0
+        RaiseEvent Array_RemoveTagBusy(mRemoveTagBusy)
         RaiseEvent ErrorHandling(2004)
         Return mErrorCode
 
@@ -525,9 +527,7 @@ M_Error:
             mHiArray = UBound(OPCTagTemp(mCurrentGrpIndex).Name) ' Reset Array
         End If
 
-        ' Clearing stops one below the upper bound. With a UBound of 10, entries 0 to 9 are
-        ' cleared and entry 10 keeps its old name.
-        If mHiArray > 0 Then mHiArray -= 1
+        ' Entries 0 to the upper bound are cleared, so no name of an earlier, longer list stays.
         For miLoop1 = 0 To mHiArray
             If mMemType = 0 Then
                 OPCTagConn(mCurrentGrpIndex).Name(miLoop1) = ""

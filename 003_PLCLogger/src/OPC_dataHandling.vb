@@ -52,7 +52,7 @@ Public Class OPC_dataHandling
                 ItemIND = CInt(mClientHnd(ix))
                 OPCTagValue(ItemIND).Active = True
                 'detect whether to store new data from OPC server
-                If mItemVal(ix) <> Nothing Then
+                If mItemVal(ix) IsNot Nothing Then
                     OPCTagValue(ItemIND).ItemValue = mItemVal(ix).ToString
                 Else
                     OPCTagValue(ItemIND).ItemValue = ""
@@ -62,7 +62,7 @@ Public Class OPC_dataHandling
                 OPCTagValue(ItemIND).TimeStamps = mTimeStamps(ix).ToString
                 mChangeArray(ix) = ItemIND
             Next ix
-            RaiseEvent OPCDataHandling_Transfer(ix, mChangeArray)
+            RaiseEvent OPCDataHandling_Transfer(mNumItem, mChangeArray)
         End SyncLock
     End Sub
 End Class

@@ -205,6 +205,7 @@ L0:     Return False
         AddOPCGroup.Enabled = True
         RemoveOPCGroup.Enabled = False
         cmdremove.Enabled = False
+        cmdApply.Enabled = False
         treeTag.Nodes.Clear()
         lstTagId.Items.Clear()
         lstAddTag.Items.Clear()
@@ -286,7 +287,7 @@ L0:
         ' Children are cleared and rebuilt on every selection, so selecting a node again does not
         ' duplicate its branches.
         objNode.Nodes.Clear()
-        If UBound(mRetData) = 0 Then
+        If mRetData Is Nothing OrElse UBound(mRetData) = 0 Then
             Exit Sub
         End If
         For i = 1 To UBound(mRetData)
@@ -474,6 +475,7 @@ L0:     TagName = ""
         End If
         If mRetValue <> 1 Then
             MsgBox("Failed to add the OPC tags !", MsgBoxStyle.Critical, "PLC Logger error")
+            Exit Sub
         End If
         ' The live server is released before the XML is written, because Create_tempXML reads only
         ' the memory arrays.
@@ -653,6 +655,7 @@ L0:     Return CONST_ERROR
             Next
             lblTotalTag.Text = "Tag: " & lstAddTag.Items.Count
             cmdApply.Enabled = True
+            mOPCActive = True
             mOPCServerSave = True
             mOPCServerCount = 0
             mOPCGroupCount = 0

@@ -318,6 +318,7 @@ Next_step:
         Node = Nothing
         doc = Nothing
 
+        If FindElement = False Then Return strReturn
         Return 1
 
 PROC_ERR:
@@ -344,7 +345,7 @@ PROC_ERR:
 
             If NodeOperation.LocalName.ToLower = NodeUpdate.ToLower Then
 
-                For ElementIndex = ElementIndex To CInt(NodeOperation.ChildNodes.Count - 1)
+                For ElementIndex = 0 To CInt(NodeOperation.ChildNodes.Count - 1)
                     Node = NodeOperation.ChildNodes.Item(ElementIndex)
 
                     If FindElement = False And Node.LocalName.ToLower = ElementUpdate.ToLower Then
@@ -362,6 +363,7 @@ PROC_ERR:
 
 Next_step:
 
+        If FindElement = False Then Return strReturn
         doc.Save(mXMLfile)
 
         NodeOperation = Nothing

@@ -58,7 +58,7 @@ Public Class clsDisk
                 ' bytes gives 5120.
                 Freecount = (FreeSpace \ 1024) \ 1024
 
-                freebyteStr = Format(Freecount, "######,##")
+                freebyteStr = Format(Freecount, "######,#0")
                 RaiseEvent DiskSpace(Freecount)
 
                 ' A rtByteType other than 0 or 1 returns "-1" even though the space was read.

@@ -1,8 +1,8 @@
 ' Stand-in for the OPC DA Automation wrapper (a COM library that is not to be had here). An OPC
 ' server drives other machines, so it is not rebuilt: this one serves items from text files. The
 ' folder named by the environment variable OPC_SIM_DIR holds one file per server, <ProgID>.txt,
-' one item a line, Branch.Sub.Leaf=value. Only the members that the project calls are here, and
-' the arrays they hand out are indexed from 1, as OPC Automation's are.
+' one item a line, Branch.Sub.Leaf=value, a number served as a number. Only the members that the
+' project calls are here, and the arrays they hand out are indexed from 1, as OPC Automation's are.
 
 Public Interface IOPCAutoServer
     Function GetOPCServers(Optional ByVal Node As Object = Nothing) As Object
@@ -184,13 +184,20 @@ Public Class OPCGroup
             Dim changed As List(Of OPCItems.Item) = mItems.Changed(values)
             If changed.Count = 0 Then Continue Do
             Dim clientHandles As Array = OPCServer.OneBased(changed.Select(Function(i) i.ClientHandle).ToList())
-            Dim itemValues As Array = OPCServer.OneBased(changed.Select(Function(i) CObj(i.Value)).ToList())
+            Dim itemValues As Array = OPCServer.OneBased(changed.Select(Function(i) Typed(i.Value)).ToList())
             Dim qualities As Array = OPCServer.OneBased(changed.Select(Function(i) 192).ToList())
             Dim readAt As Date = Date.Now
             Dim stamps As Array = OPCServer.OneBased(changed.Select(Function(i) readAt).ToList())
             RaiseEvent DataChange(0, changed.Count, clientHandles, itemValues, qualities, stamps)
         Loop
     End Sub
+
+    ''' <summary>A number is served as a number, as a server serves a numeric item; other text as text.</summary>
+    Private Shared Function Typed(ByVal value As String) As Object
+        Dim number As Double
+        If Double.TryParse(value, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, number) Then Return number
+        Return value
+    End Function
 End Class
 
 Public Class OPCItems

@@ -37,7 +37,8 @@ Public Class ExporterTests
     <Fact>
     Public Sub MovesTheTopLevelFilesIntoANewDestinationAndLogsEachMoveAndDelete()
         Source("a.csv")
-        Source("b.csv")
+        ' The source folder's name inside a file name stays as it is.
+        Source("b_src.csv")
         Directory.CreateDirectory(Path.Combine(Work, "src", "sub"))
         Directory.CreateDirectory(Path.Combine(Work, "dst"))
         IO.File.WriteAllText(Path.Combine(Work, "dst", "a.csv"), "old")
@@ -47,10 +48,11 @@ Public Class ExporterTests
         Assert.Contains("Start exporting the files...", output)
         Assert.Contains("Done.", output)
         Assert.Equal("a.csv", IO.File.ReadAllText(Path.Combine(Work, "dst", "a.csv")))
-        Assert.True(IO.File.Exists(Path.Combine(Work, "dst", "b.csv")))
+        Assert.True(IO.File.Exists(Path.Combine(Work, "dst", "b_src.csv")))
         Assert.Empty(Directory.GetFiles(Path.Combine(Work, "src")))
         Assert.True(Directory.Exists(Path.Combine(Work, "src", "sub")))
-        Assert.Equal({"Delete file: dst/a.csv", "Move file: dst/a.csv", "Move file: dst/b.csv"}, Logged())
+        ' By file, in the order logged: a.csv's delete comes before its move.
+        Assert.Equal({"Delete file: dst/a.csv", "Move file: dst/a.csv", "Move file: dst/b_src.csv"}, Logged().OrderBy(Function(l) l.Split(" "c).Last()))
     End Sub
 
     <Fact>
@@ -80,7 +82,7 @@ Public Class ExporterTests
     End Sub
 
     <Fact>
-    Public Sub WithADelaySkipsTheExceptFileAndRecentlyAccessedFilesButWithoutMovesAll()
+    Public Sub SkipsTheExceptFileAndWithADelayRecentlyAccessedFiles()
         Dim recent As String = Source("recent.csv", Date.Now.AddSeconds(-10))
         Dim old As String = Source("old.csv", Date.Now.AddMinutes(-2))
         Dim current As String = Source("current.csv", Date.Now.AddMinutes(-2))
@@ -91,6 +93,6 @@ Public Class ExporterTests
         Assert.Equal({"old.csv"}, Directory.GetFiles(dest).Select(Function(f) Path.GetFileName(f)))
 
         Assert.Equal(1, engine.ExportCSV(Path.Combine(Work, "src"), dest, "0", current))
-        Assert.Empty(Directory.GetFiles(Path.Combine(Work, "src")))
+        Assert.Equal({current}, Directory.GetFiles(Path.Combine(Work, "src")))
     End Sub
 End Class

@@ -105,10 +105,6 @@ Public Class PLCLoggerTests
                    view.GroupUpdateRate.Text = "100"
                    view.AddOPCGroup.PerformClick()
                    Assert.Equal("Line1,Plant", Tree(view.treeTag.Nodes))
-                   view.RemoveOPCGroup.PerformClick()
-                   Assert.Equal(0, view.treeTag.Nodes.Count)
-                   view.AddOPCGroup.PerformClick()
-
                    view.treeTag.SelectedNode = view.treeTag.Nodes(0)
                    Assert.Equal("Line1(Motor)", Tree(view.treeTag.Nodes).Substring(0, 12))
                    view.treeTag.SelectedNode = view.treeTag.Nodes(0).Nodes(0)
@@ -117,15 +113,20 @@ Public Class PLCLoggerTests
                    DoubleClick(view.lstTagId, 0)
                    Assert.StartsWith("The indentical OPC tag found in the OPC server group !", UI.Messages.Last())
 
+                   ' Removing the group takes its tags, and with them Apply.
+                   view.RemoveOPCGroup.PerformClick()
+                   Assert.Equal(0, view.treeTag.Nodes.Count)
+                   Assert.False(view.cmdApply.Enabled)
+                   view.AddOPCGroup.PerformClick()
                    view.treeTag.SelectedNode = view.treeTag.Nodes(0)
-                   For i As Integer = 0 To 9
-                       DoubleClick(view.lstTagId, i)
+                   For i As Integer = 0 To 10
+                       DoubleClick(view.lstTagId, i Mod 10)
                    Next
                    Assert.StartsWith("The OPC tags to be monitored can not  exceed the maximun tag limit of 10 under LITE Edition.", UI.Messages.Last())
                    Assert.Equal(10, view.lstAddTag.Items.Count)
                    view.lstAddTag.SelectedIndex = 0
                    view.cmdremove.PerformClick()
-                   Assert.Equal("Line1.T1", Items(view.lstAddTag)(0))
+                   Assert.Equal("Line1.T2", Items(view.lstAddTag)(0))
 
                    UI.Answers.Enqueue(DialogResult.No)
                    view.cmdApply.PerformClick()
@@ -135,7 +136,7 @@ Public Class PLCLoggerTests
                    Assert.Contains("<OPCServerName>Sim.Server.1</OPCServerName>", project)
                    Assert.Contains("<Name>Line1.T9</Name>", project)
                    Assert.Equal("OPC Server(Connection(Name: Sim.Server.1,Node: ,Active: True),Group(Name: Group1,Update rate: 100 ms,Description: ,Active: True,Deadband: 0 %),OPC tag(" &
-                                "Line1.T1,Line1.T2,Line1.T3,Line1.T4,Line1.T5,Line1.T6,Line1.T7,Line1.T8,Line1.T9))", Tree(main.treeXML.Nodes))
+                                "Line1.T2,Line1.T3,Line1.T4,Line1.T5,Line1.T6,Line1.T7,Line1.T8,Line1.T9,Line1.T10))", Tree(main.treeXML.Nodes))
                End Sub)
     End Sub
 
@@ -157,6 +158,19 @@ Public Class PLCLoggerTests
                    main.mnuSaveAs.PerformClick()
                    Assert.Equal("p2.xml", Path.GetFileName(main.mCurrProject))
                    Assert.Equal(File.ReadAllText(applied), File.ReadAllText(saveAs))
+
+                   ' Save As onto an existing project replaces it once the dialog's question is
+                   ' answered; a cancelled Save As keeps the project, which Save then saves.
+                   App.Project(Project1, "Line1.T2")
+                   UI.AnswerFileDialog(main.diaSave, Project1)
+                   main.mnuSaveAs.PerformClick()
+                   Assert.Equal(File.ReadAllText(applied), File.ReadAllText(Project1))
+                   UI.AnswerFileDialog(main.diaSave, "/elsewhere/p3.xml")
+                   main.mnuSaveAs.PerformClick()
+                   Assert.Equal(Project1, main.mCurrProject)
+                   App.Project(Project1, "Line1.T2")
+                   main.mnuSave.PerformClick()
+                   Assert.Equal(File.ReadAllText(applied), File.ReadAllText(Project1))
                End Sub)
     End Sub
 
@@ -204,6 +218,7 @@ Public Class PLCLoggerTests
                    Dim project As String = File.ReadAllText(Project1)
                    Assert.DoesNotContain("Line1.T1<", project)
                    Assert.Contains("<Name>Line1.T3</Name>", project)
+                   Assert.Null(UI.Field(view, "_ConnectedOPCServer"))
                End Sub)
     End Sub
 
@@ -331,6 +346,16 @@ Public Class PLCLoggerTests
                    Dim shown As Long = CLng(main.st_Disk.Text.Split(" "c)(2))
                    Assert.InRange(shown, freeMB - 100, freeMB + 100)
                    Assert.Equal("Min. disk space required : " & Format(shown * 0.1, "#,#") & " MBytes.", main.st_MinDiskSpace.Text)
+
+                   ' With the check on, logging stops once free space is at most the configured minimum.
+                   StartLogging(main)
+                   mDiskMin = shown \ 2
+                   mDiskMinActive = True
+                   UI.Pump(2)
+                   Assert.True(main.mnuStop.Enabled)
+                   mDiskMin = shown + 1000
+                   Assert.True(UI.Pump(3, Function() Not main.mnuStop.Enabled))
+                   Assert.Equal("Datalogging is stopped due to low disk space.", main.nIcon.BalloonTipText)
                End Sub)
     End Sub
 

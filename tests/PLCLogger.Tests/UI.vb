@@ -61,7 +61,7 @@ Public Module UI
         FileAnswers(dialog) = path
     End Sub
 
-    Private Function Field(ByVal owner As Object, ByVal name As String) As Object
+    Public Function Field(ByVal owner As Object, ByVal name As String) As Object
         Dim type As Type = owner.GetType()
         Do Until type.GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic) IsNot Nothing
             type = type.BaseType
