@@ -34,18 +34,14 @@ Public Class CallProcess
     ''' <remarks>Return -1 if exception occured</remarks>
     Function RunApp() As Integer
         On Error GoTo Err_Handle
-        Dim myProcess As Process
         Dim myProcessStartInfo As ProcessStartInfo
-        Dim NoOfRun As Integer
 
-        NoOfRun = 0
         ' Returns -2 when the file is missing, -1 on error, and 1 once the start is requested.
         If Not File.Exists(mfile) Then
             Return -2
         End If
 
         'Run the command file in background
-        myProcess = New System.Diagnostics.Process()
         myProcessStartInfo = New ProcessStartInfo(mfile)
 
         If (mMode = 1) Then
@@ -63,7 +59,6 @@ Public Class CallProcess
         ' end.
         Process.Start(myProcessStartInfo)
 
-        myProcess = Nothing
         myProcessStartInfo = Nothing
         Return 1
 Err_Handle:

@@ -140,11 +140,9 @@ Err_handle:
 
         Dim objSetting As New XmlWriterSettings
         Dim xwriter As XmlWriter
-        Dim bCreated As Integer
         objSetting.Indent = True
         objSetting.NewLineOnAttributes = True
 
-        bCreated = 0
         ' XmlWriter.Create overwrites an existing file, which is why callers check File.Exists
         ' first so the history is kept.
         xwriter = Xml.XmlWriter.Create(mXMLfile, objSetting)

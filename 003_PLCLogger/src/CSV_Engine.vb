@@ -63,7 +63,6 @@ Public Class CSV_Engine
     ''' </summary>
     Public Sub Start_Logging()
         Dim sngFile As String = ""
-        Dim DiskState As Integer = 0
 
         If Not File.Exists(mCSVFile) Then
             RaiseEvent Error_code(12, mCSVFile)
@@ -115,8 +114,6 @@ Public Class CSV_Engine
     Public Function ExportCSV(ByVal SourceFolder As String, ByVal DestFolder As String) As Integer
         Dim rtStr As Integer = 0
 
-        Dim sfiles As String
-        Dim dfiles As String
         Dim existFiles As String
         Dim tmpName As String
 

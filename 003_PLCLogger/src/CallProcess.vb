@@ -35,13 +35,11 @@ Public Class CallProcess
         ' Returns -2 when the program file is missing and 1 once the start call returns.
         Dim rtStr As Integer = 0
         Dim mystartinfo As ProcessStartInfo
-        Dim myProcess As Process
 
         If Not IO.File.Exists(mfile) Then
             rtStr = -2
         Else
 
-            myProcess = New Process
             mystartinfo = New ProcessStartInfo(mfile, mArg)
             'WindowMode -> 0:Normal, 1: minimized, 2: hidden, 3: maximize
             If mMode = 1 Then
@@ -54,7 +52,6 @@ Public Class CallProcess
                 mystartinfo.WindowStyle = ProcessWindowStyle.Maximized
             End If
             Process.Start(mystartinfo)
-            myProcess = Nothing
             mystartinfo = Nothing
             rtStr = 1
         End If

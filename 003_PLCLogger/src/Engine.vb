@@ -125,7 +125,6 @@ Error1:
         On Error GoTo Error1
 
         Dim OPC_Item_Error As Boolean = False
-        Dim csIndex As Integer = 0
 
         ' Set before AddItems so the new items start active and report changes.
         ConnectedGroup.OPCItems.DefaultIsActive = True
@@ -311,8 +310,6 @@ Error1:
     ''' </summary>
     Public Function Free_OPCServer_Resource() As Integer
         On Error GoTo Error1
-
-        Dim remove_err As Integer = 0
 
         mOPCConnect = False
 

@@ -671,7 +671,6 @@ L0:
         Dim value() As String
         Dim Arrayfunc As OPCArrayHandling
         Dim ret As Integer
-        Dim mCount As Integer
 
         On Error GoTo L0
 
@@ -679,7 +678,6 @@ L0:
 
         xmlRead = New XML_engine(ProjectName)
         Arrayfunc = New OPCArrayHandling
-        mCount = 0
 
         ' ArrayMax follows the edition's tag limit set in Loggermain_Load, 10 or 100.
         Arrayfunc.ArrayMax = mTagDim

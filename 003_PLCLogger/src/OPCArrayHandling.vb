@@ -119,7 +119,6 @@ Public Class OPCArrayHandling
         Dim mIndex As Integer
         Dim mValidIndex As Boolean = False
         Dim mValidName As Boolean = False
-        Dim mIndexGroupused As Integer = -1
         mIndex = -1
         On Error GoTo M_Error
 

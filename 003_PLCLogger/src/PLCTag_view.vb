@@ -49,7 +49,6 @@ Public Class PLCTag_view
 
     Private Function Connect_to_OPCServer(ByVal OPCserverName As String, Optional ByVal OPCNode As String = "") As Integer
         On Error GoTo L0
-        Const CONST_ERROR As Integer = 0
         ConnectedOPCServer = New OPCAutomation.OPCServer
         ConnectedOPCServer.Connect(OPCserverName, OPCNode)
         Return 1
@@ -58,7 +57,6 @@ L0:     Return -1
     End Function
     Private Sub cmdConnectOPC_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdConnectOPC.Click
         On Error GoTo L0
-        Const CONST_ERROR As Integer = 0
         Dim mMemLoc As Integer = 0
         If lstOPC.SelectedIndex > -1 Then
             mMemLoc = OPCMemoryHnd.GetOPCServerToUse()
@@ -80,7 +78,6 @@ L0:     MsgBox("Failed to connect to OPC server !", MsgBoxStyle.Critical, "OPC S
     End Sub
     Private Sub cmdDisconnect_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdDisconnect.Click
         On Error GoTo L0
-        Const CONST_ERROR As Integer = 0
         If ConnectedOPCServer.OPCGroups.Count > 0 Then
             ConnectedOPCServer.OPCGroups.Remove(ConnectedGroup.Name)
             ConnectedGroup = Nothing
@@ -145,10 +142,8 @@ L0:     Return -1
     End Function
     Private Function AddOPC_Group(ByVal ArrIndex As Integer) As Boolean
         On Error GoTo L0
-        Const CONST_ERROR As Integer = 0
         ' The group slot is kept so cmdApply_Click can set CurrentGroupIndex from it.
         mOPCGroupCount = ArrIndex
-        Dim BooleanValue As Boolean = False
         ' CheckState converts to Boolean: Unchecked (0) gives False, and any other state gives
         ' True.
         ConnectedOPCServer.OPCGroups.DefaultGroupIsActive = GroupActiveState.CheckState
@@ -192,7 +187,6 @@ L0:     Return False
     End Sub
     Private Sub RemoveOPCGroup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RemoveOPCGroup.Click
         On Error GoTo L0
-        Const CONST_ERROR As Integer = 0
         ' The group is removed by the text box name. That box is disabled while a group exists, so
         ' it still holds the name the group was added with.
         ConnectedOPCServer.OPCGroups.Remove(OPCGroupName.Text)
@@ -214,7 +208,6 @@ L0:     MsgBox("Failed to remove the OPC group !" & vbCrLf & vbCrLf & Err.Descri
     End Sub
     Public Sub ZoomFirstLevel()
         On Error GoTo L0
-        Const CONST_ERROR As Integer = 0
         Dim sTags() As String
         Dim mRetType As Integer
         Dim i As Integer
@@ -228,7 +221,6 @@ L0:
     End Sub
     Public Sub Show_OPCBrowswerSub(ByVal mTagId As String, ByRef mTagOPCRet() As String, ByRef retType As Integer, Optional ByVal mMode As Integer = 0)
         On Error GoTo L0
-        Const CONST_ERROR As Integer = 0
         If mMode = 0 Then
             ' In mode 0 the browser steps down the given path. Mode 1 stays at the root to list
             ' the first level.
@@ -267,13 +259,11 @@ L0:
     End Sub
     Private Sub treeTag_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles treeTag.AfterSelect
         Dim i As Integer
-        Dim mNodeCount As Integer
         Dim mTagFullpath As String
         Dim mRetData() As String
         Dim mRettype As Integer
         Dim objNode As System.Windows.Forms.TreeNode
         Dim objTreeview As New System.Windows.Forms.TreeView
-        mNodeCount = 0
         objTreeview = treeTag
         objNode = objTreeview.SelectedNode
         ' FullPath joins node texts with the TreeView's default backslash separator. This changes
@@ -626,8 +616,6 @@ L0:     Return CONST_ERROR
 L0:     Return CONST_ERROR
     End Function
     Private Sub tmrEditPLC_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrEditPLC.Tick
-        Dim mTagInfo As String = ""
-        Dim bConnected As Boolean = False
         If Load_OPCLogger_Project(Loggermain.mCurrProject) <> 1 Then
             MsgBox("Failed to read the PLC project file !", MsgBoxStyle.Information, "PLC Logger error")
         ElseIf OPCServerTemp(0).Name = "" Or OPCServerTemp(0).Connected = False Then

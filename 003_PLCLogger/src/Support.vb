@@ -380,10 +380,8 @@ PROC_ERR:
     Public Function Create_XML() As Integer
         On Error GoTo PROC_ERR
         Dim xws As New XmlWriterSettings()
-        Dim strReturn As Integer
         xws.Indent = True
         xws.NewLineOnAttributes = True
-        strReturn = 0
 
         If System.IO.File.Exists(mXMLfile) = True Then Return 2
 
@@ -407,10 +405,8 @@ PROC_ERR:
     Public Function Create_XMLsetting() As Integer
         On Error GoTo PROC_ERR
         Dim xws As New XmlWriterSettings()
-        Dim strReturn As Integer
         xws.Indent = True
         xws.NewLineOnAttributes = True
-        strReturn = 0
 
         If System.IO.File.Exists(mXMLfile) = True Then
             System.IO.File.Delete(mXMLfile)
@@ -823,7 +819,6 @@ PROC_ERR:
 
         ' Get the node name.
         Dim nname As String = ""
-        Dim strReturn As Integer = 0
         Dim xNode As XmlNode
 
         If (xmlnode.Name.StartsWith("#")) Then
