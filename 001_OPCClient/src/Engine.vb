@@ -51,11 +51,9 @@ Public Class Engine
 
     Public Sub GetOPCServer_Installed(ByRef OPCServerArray As Array)
         On Error GoTo err_Getsvr
-        Dim tmp
 
         AnOPCServer = New OPCAutomation.OPCServer
-        tmp = AnOPCServer.GetOPCServers
-        OPCServerArray = CType(tmp, Array)
+        OPCServerArray = AnOPCServer.GetOPCServers
         AnOPCServer = Nothing
         Exit Sub
 

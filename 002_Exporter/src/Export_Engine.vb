@@ -59,7 +59,7 @@ Public Class Export_Engine
             End If
             'Check file date
             If Delay > 0 Then
-                file_date = Get_FileInfo(file_name.ToString)
+                file_date = Get_FileInfo(file_name)
                 If IsDate(file_date) Then
                     ' With a Delay of 60, a file last accessed 30 seconds ago stays for a later
                     ' run, and one accessed 90 seconds ago moves.
@@ -120,8 +120,6 @@ Err_handle:
 
     Private Function Get_FileInfo(ByVal filename As String) As String
         Dim objFile As New System.IO.FileInfo(filename)
-        Dim result As String
-        result = objFile.LastAccessTime.ToString
-        Return result
+        Return objFile.LastAccessTime.ToString
     End Function
 End Class

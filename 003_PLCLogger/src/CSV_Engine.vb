@@ -62,13 +62,12 @@ Public Class CSV_Engine
     ''' Error 12 reports a missing CSV file. Error 10 reports a failed save.
     ''' </summary>
     Public Sub Start_Logging()
-        Dim sngFile As String = ""
 
         If Not File.Exists(mCSVFile) Then
             RaiseEvent Error_code(12, mCSVFile)
         Else
             If Data_Saving(mNumItem, mClientHnd, mItemValue, mQualities, mTimeStamps) <> 1 Then
-                RaiseEvent Error_code(10, sngFile)
+                RaiseEvent Error_code(10, "")
             End If
         End If
     End Sub

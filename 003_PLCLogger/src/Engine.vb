@@ -172,22 +172,19 @@ Error1:
         'At the connect moment, the global setting will be loaded.
         On Error GoTo Error1
 
-        Dim bConnect_result As Boolean = False
-
         ' Cleared first so InUse stays False after a failed attempt.
         mOPCConnect = False
 
         ' An empty server name returns False without raising any event.
-        If mOPCServer_name = "" Then Return bConnect_result
+        If mOPCServer_name = "" Then Return False
         ConnectedOPCServer = New OPCServerClass
 
         ConnectedOPCServer.Connect(mOPCServer_name, mOPCNode)
-        bConnect_result = True
         mOPCConnect = True
 
         RaiseEvent OPC_Connected(mOPCServer_name, mOPCNode)
 
-        Return bConnect_result
+        Return True
 
 Error1:
         RaiseEvent OPC_Error(1003)
@@ -200,14 +197,12 @@ Error1:
     ''' </summary>
     Public Function Disconnect() As Boolean
         On Error GoTo Error1
-        Dim bDisconnect_result As Boolean = False
 
         mOPCConnect = False
         ConnectedOPCServer.Disconnect()
-        bDisconnect_result = True
 
         RaiseEvent OPC_Disconnected(mOPCServer_name, mOPCNode)
-        Return bDisconnect_result
+        Return True
 
 Error1:
         RaiseEvent OPC_Error(1004)
@@ -265,9 +260,7 @@ Error1:
     Public Function AddGroup(ByVal GroupName As String, ByVal GroupUpdateRate As Integer, ByVal GroupDeadband As Integer, ByVal GroupActive As Boolean, Optional ByVal GroupRemark As String = "") As Boolean
         On Error GoTo Error1
 
-        Dim bAddGroup_result As Boolean = False
-
-        If GroupName = "" Then Return bAddGroup_result
+        If GroupName = "" Then Return False
 
         ' Update rate is in milliseconds. 0 or 70000 becomes 1000.
         If (GroupUpdateRate <= 0) Or (GroupUpdateRate > 60000) Then GroupUpdateRate = 1000
@@ -337,8 +330,6 @@ Error1:
     Public Function RemoveGroup(ByVal Groupname As String, Optional ByVal removeAll As Integer = 0) As Boolean
         On Error GoTo Error1
 
-        Dim bRemoveGroup_result As Boolean = False
-
         If (removeAll = 1) And (ConnectedGroup Is Nothing = False) Then
             ConnectedOPCServer.OPCGroups.RemoveAll()
             Return True
@@ -349,7 +340,7 @@ Error1:
             Return True
         End If
 
-        Return bRemoveGroup_result
+        Return False
 Error1:
         RaiseEvent OPC_Error(1006)
         Return False
@@ -362,13 +353,11 @@ Error1:
     Public Function RemoveOPCTags() As Integer
         On Error GoTo Error1
 
-        Dim remove_err As Integer = 0
-
         If ConnectedGroup Is Nothing = True Then Return 2
 
         ConnectedGroup.OPCItems.Remove(mOPCItemCount - 1, ItemServerHnd, AddItemServerErrors)
 
-        Return remove_err
+        Return 0
 Error1:
         Return -1
     End Function

@@ -14,7 +14,7 @@ Public Class Loggermain
     Private Const DEVELOPER_EMAIL As String = "mailto:support@brightline.example"
     Private Const CHK_PRODUCT_SITE As String = "http://brightline.example/plclogger"
     Private USERMANUAL As String = Application.StartupPath & "\PLCLogger_UM_290.pdf"
-    Private mProductVersion As String = Application.ProductVersion.ToString
+    Private mProductVersion As String = Application.ProductVersion
 
     Private WithEvents Logger1 As New Engine
     Private WithEvents OPCDataDecode As New OPC_dataHandling
@@ -296,7 +296,7 @@ L0:
         ' local mDBCreate shadows the form field.
         If mDBCreate Then
             filename = mFolder & "\LogOPC" & _
-                    TimeString.Replace(":", "").ToString() & ".csv"
+                    TimeString.Replace(":", "") & ".csv"
 
             mCSV.Create_CSVfile(filename, "" & """Tagname""" & "," + """Values""" + "," + """Qualities""" + _
                                     "," + """Timestamp""" + "")
@@ -374,7 +374,7 @@ L0:
             ' TimeString has its colons removed, so 14:05:09 gives LogOPC140509.csv. Two files
             ' opened within the same second share one name.
             TempFile = mFolder & "\LogOPC" & _
-                    TimeString.Replace(":", "").ToString() & ".csv"
+                    TimeString.Replace(":", "") & ".csv"
 
             ret = mCSV.Create_CSVfile(TempFile, "" & """Tagname""" & "," + """Values""" + "," + _
                     """Qualities""" + "," + """Timestamp""" + "")
@@ -856,15 +856,12 @@ L0:
     Public Sub Show_TaskIcon_message(ByRef mIcon As NotifyIcon, ByVal datamessages As String, _
                 ByVal mIconType As Integer, ByVal mIcontime As Integer, ByVal mTitle As String)
         On Error GoTo L0
-        Dim NotifyIcon As New System.Windows.Forms.NotifyIcon()
 
-        NotifyIcon = mIcon
-        NotifyIcon.BalloonTipTitle = mTitle
-        ' mIconType converts to ToolTipIcon, where 1 is Info and 3 is Error. The new NotifyIcon is
-        ' replaced by mIcon at once, and errors are ignored.
-        NotifyIcon.BalloonTipIcon = mIconType
-        NotifyIcon.BalloonTipText = datamessages
-        NotifyIcon.ShowBalloonTip(mIcontime)
+        mIcon.BalloonTipTitle = mTitle
+        ' mIconType converts to ToolTipIcon, where 1 is Info and 3 is Error. Errors are ignored.
+        mIcon.BalloonTipIcon = mIconType
+        mIcon.BalloonTipText = datamessages
+        mIcon.ShowBalloonTip(mIcontime)
         Exit Sub
 L0:
     End Sub
@@ -1016,7 +1013,7 @@ L0:
             Return "-"
         End If
 
-        Show_Save = diaSave.FileName.ToString
+        Show_Save = diaSave.FileName
         Exit Function
 L0:
     End Function

@@ -263,9 +263,7 @@ L0:
         Dim mRetData() As String
         Dim mRettype As Integer
         Dim objNode As System.Windows.Forms.TreeNode
-        Dim objTreeview As New System.Windows.Forms.TreeView
-        objTreeview = treeTag
-        objNode = objTreeview.SelectedNode
+        objNode = treeTag.SelectedNode
         ' FullPath joins node texts with the TreeView's default backslash separator. This changes
         ' it to dots, e.g. "Dev1\Area" becomes "Dev1.Area".
         mTagFullpath = objNode.FullPath.Replace("\", ".")
@@ -298,7 +296,6 @@ L0:
         Const CONST_NO As Integer = 0
         Dim mListItemcount As Integer = OPCLst.Items.Count
         Dim i As Integer = 0
-        Dim j As Integer = CONST_NO
         If mListItemcount > 0 And OPCTag <> "" Then
             For i = 0 To mListItemcount - 1
                 ' The comparison ignores case, so "Dev1.Temp" and "DEV1.TEMP" count as the same
@@ -309,7 +306,7 @@ L0:
                 End If
             Next
         End If
-        Return j
+        Return CONST_NO
 L0:     TagName = ""
         Return CONST_ERROR
     End Function

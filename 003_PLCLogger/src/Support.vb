@@ -290,20 +290,19 @@ Public Class XML_engine
         Dim NodeIndex As Integer = 0
         Dim ElementIndex As Integer = 0
         Dim FindElement As Boolean = False
-        Dim strReturn As Integer = 0
 
-        If System.IO.File.Exists(mXMLfile) = False Or NodeRead = "" Then Return strReturn
+        If System.IO.File.Exists(mXMLfile) = False Or NodeRead = "" Then Return 0
         Dim doc As New XmlDocument()
 
         doc.Load(mXMLfile)
-        For NodeIndex = 0 To CInt(doc.DocumentElement.ChildNodes.Count - 1)
+        For NodeIndex = 0 To doc.DocumentElement.ChildNodes.Count - 1
 
             NodeOperation = doc.DocumentElement.ChildNodes.Item(NodeIndex)
 
             If NodeOperation.LocalName.ToLower = NodeRead.ToLower And FindElement = False Then
                 FindElement = True
                 ReDim ElementVal(NodeOperation.ChildNodes.Count)
-                For ElementIndex = 0 To CInt(NodeOperation.ChildNodes.Count - 1)
+                For ElementIndex = 0 To NodeOperation.ChildNodes.Count - 1
                     Node = NodeOperation.ChildNodes.Item(ElementIndex)
                     ElementVal(ElementIndex) = Node.InnerText
                 Next
@@ -318,7 +317,7 @@ Next_step:
         Node = Nothing
         doc = Nothing
 
-        If FindElement = False Then Return strReturn
+        If FindElement = False Then Return 0
         Return 1
 
 PROC_ERR:
@@ -333,19 +332,18 @@ PROC_ERR:
         Dim NodeIndex As Integer = 0
         Dim ElementIndex As Integer = 0
         Dim FindElement As Boolean = False
-        Dim strReturn As Integer = 0
 
-        If System.IO.File.Exists(mXMLfile) = False Or NodeUpdate = "" Or ElementUpdate = "" Then Return strReturn
+        If System.IO.File.Exists(mXMLfile) = False Or NodeUpdate = "" Or ElementUpdate = "" Then Return 0
         Dim doc As New XmlDocument()
 
         doc.Load(mXMLfile)
-        For NodeIndex = 0 To CInt(doc.DocumentElement.ChildNodes.Count - 1)
+        For NodeIndex = 0 To doc.DocumentElement.ChildNodes.Count - 1
 
             NodeOperation = doc.DocumentElement.ChildNodes.Item(NodeIndex)
 
             If NodeOperation.LocalName.ToLower = NodeUpdate.ToLower Then
 
-                For ElementIndex = 0 To CInt(NodeOperation.ChildNodes.Count - 1)
+                For ElementIndex = 0 To NodeOperation.ChildNodes.Count - 1
                     Node = NodeOperation.ChildNodes.Item(ElementIndex)
 
                     If FindElement = False And Node.LocalName.ToLower = ElementUpdate.ToLower Then
@@ -363,7 +361,7 @@ PROC_ERR:
 
 Next_step:
 
-        If FindElement = False Then Return strReturn
+        If FindElement = False Then Return 0
         doc.Save(mXMLfile)
 
         NodeOperation = Nothing
@@ -432,9 +430,8 @@ PROC_ERR:
     Public Function Insert_MinLogSpace(ByVal MinLogBytes As String, ByVal WarnEnable As Boolean) As Integer
         On Error GoTo PROC_ERR
         Dim elementParent, element, elementStatus As XmlElement
-        Dim strReturn As Integer = 0
 
-        If System.IO.File.Exists(mXMLfile) = False Or CDbl(MinLogBytes) < MIN_DISKLIMIT Then Return strReturn
+        If System.IO.File.Exists(mXMLfile) = False Or CDbl(MinLogBytes) < MIN_DISKLIMIT Then Return 0
 
         Dim doc As New XmlDocument()
 
@@ -469,9 +466,8 @@ PROC_ERR:
     Public Function Insert_CSVLocation(ByVal CSVFolder As String, ByVal SQLFolder As String) As Integer
         On Error GoTo PROC_ERR
         Dim elementParent, element, element_sql As XmlElement
-        Dim strReturn As Integer = 0
 
-        If System.IO.File.Exists(mXMLfile) = False Or (System.IO.Directory.Exists(CSVFolder) = False Or System.IO.Directory.Exists(SQLFolder) = False) Then Return strReturn
+        If System.IO.File.Exists(mXMLfile) = False Or (System.IO.Directory.Exists(CSVFolder) = False Or System.IO.Directory.Exists(SQLFolder) = False) Then Return 0
 
         Dim doc As New XmlDocument()
 
@@ -502,9 +498,8 @@ PROC_ERR:
     Public Function Insert_LogMode(ByVal ModeLog As Integer, Optional ByVal IntervalLog As Integer = 100) As Integer
         On Error GoTo PROC_ERR
         Dim elementParent, element, element2, element3 As XmlElement
-        Dim strReturn As Integer = 0
 
-        If System.IO.File.Exists(mXMLfile) = False Or (IntervalLog < 1 Or IntervalLog > 60000) Or ModeLog < 0 Then Return strReturn
+        If System.IO.File.Exists(mXMLfile) = False Or (IntervalLog < 1 Or IntervalLog > 60000) Or ModeLog < 0 Then Return 0
 
         Dim doc As New XmlDocument()
 
@@ -552,8 +547,7 @@ PROC_ERR:
         Dim elementParent, elementActive As XmlElement
         Dim elementCom As XmlComment
         Dim element, element2 As XmlElement
-        Dim strReturn As Integer = 0
-        If System.IO.File.Exists(mXMLfile) = False Then Return strReturn
+        If System.IO.File.Exists(mXMLfile) = False Then Return 0
 
         Dim doc As New XmlDocument()
 
@@ -596,9 +590,8 @@ PROC_ERR:
         Dim elementParent As XmlElement
         Dim elementCom As XmlComment
         Dim Elementdeadband, element3 As XmlElement
-        Dim strReturn As Integer = 0
 
-        If System.IO.File.Exists(mXMLfile) = False Then Return strReturn
+        If System.IO.File.Exists(mXMLfile) = False Then Return 0
 
         Dim doc As New XmlDocument()
 
@@ -651,9 +644,8 @@ PROC_ERR:
         On Error GoTo PROC_ERR
         Dim elementParent, element As XmlElement
         Dim elementCom As XmlComment
-        Dim strReturn As Integer = 0
         Dim index As Integer = 0
-        If System.IO.File.Exists(mXMLfile) = False Then Return strReturn
+        If System.IO.File.Exists(mXMLfile) = False Then Return 0
 
         Dim doc As New XmlDocument()
 
@@ -694,8 +686,7 @@ PROC_ERR:
         Dim elementCom As XmlComment
         Dim element2, element3, element4, element5 As XmlElement
 
-        Dim strReturn As Integer = 0
-        If System.IO.File.Exists(mXMLfile) = False Then Return strReturn
+        If System.IO.File.Exists(mXMLfile) = False Then Return 0
         Dim doc As New XmlDocument()
 
         doc.Load(mXMLfile)
@@ -755,8 +746,7 @@ PROC_ERR:
         Dim elementParent, element As XmlElement
         Dim elementCom As XmlComment
         Dim element2, element3, element4 As XmlElement
-        Dim strReturn As Integer = 0
-        If System.IO.File.Exists(mXMLfile) = False Then Return strReturn
+        If System.IO.File.Exists(mXMLfile) = False Then Return 0
 
         Dim doc As New XmlDocument()
 

@@ -68,7 +68,7 @@ Public Class clsDisk
                     rtStr = FreeSpace
                 End If
             End If
-            Return CStr(rtStr)
+            Return rtStr
         End If
 
         Return rtStr
