@@ -31,7 +31,7 @@ Module Mod_Exporter
 
         ' Four arguments are needed, in this order: source, destination, file to skip, and delay
         ' in seconds.
-        If (UBound(arg) < 3) Then
+        If (UBound(arg) < ARG_MAX) Then
             Console.WriteLine("Warning: Please enter argument data !")
             xmllog.Insert_LogHistory(Date.Now.ToString, "No arguments found")
             Exit Sub

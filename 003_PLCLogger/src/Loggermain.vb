@@ -681,8 +681,8 @@ L0:
 
         ' ArrayMax follows the edition's tag limit set in Loggermain_Load, 10 or 100.
         Arrayfunc.ArrayMax = mTagDim
-        Arrayfunc.ConnectionMax = 1
-        Arrayfunc.GroupMax = 1
+        Arrayfunc.ConnectionMax = MAX_OPCSERVER_CONNECTION
+        Arrayfunc.GroupMax = MAX_OPC_GROUP
 
         If Arrayfunc.OPC_TagDefine(0) = True Then
             Arrayfunc.Init_ArrayVal(0)
@@ -904,7 +904,7 @@ L0:
         ' On a failed read, defaults are set and the panel opens without re-reading the file, so
         ' the defaults stay in the boxes. mLoad keeps the next check from showing a second error.
         If Read_PLCLogger_Configuration(Application.StartupPath & "\plcinit.xml", True) <> 1 Then
-            mDiskMin = 10
+            mDiskMin = MINDISK_STOPLOGGER
             mFolder = Application.StartupPath & "\CSVLog"
             mSQL_Folder = Application.StartupPath & "\SQLLog"
             txtFolder.Text = mFolder
@@ -918,7 +918,7 @@ L0:
         End If
 
         ' A stored minimum below 10 MB opens the configuration panel.
-        If mDiskMin < 10 And mLoad = False Then
+        If mDiskMin < MINDISK_STOPLOGGER And mLoad = False Then
             Show_Config(True)
             MsgBox("Error found in the OPC logger configuration file !", MsgBoxStyle.Critical, "PLC Logger error")
         End If
@@ -1095,14 +1095,14 @@ L0:
                 Exit Sub
             ElseIf retSt = 2 Then
                 mCurrProject = ""
-                MsgBox("This PLC Logger project can not be loaded due to total of OPC tag is more than " & CStr(10) & " !" _
-                        & vbCrLf & vbCrLf & "PLC Logger (LITE Edition) can monitor up to " & CStr(10) _
+                MsgBox("This PLC Logger project can not be loaded due to total of OPC tag is more than " & CStr(MAX_OPC_TAG_LITE) & " !" _
+                        & vbCrLf & vbCrLf & "PLC Logger (LITE Edition) can monitor up to " & CStr(MAX_OPC_TAG_LITE) _
                         & " OPC tags only. Please contact Brightline Software for assistance.", MsgBoxStyle.Exclamation, "Lite Edition - OPC tags error")
                 Exit Sub
             ElseIf retSt = 3 Then
                 mCurrProject = ""
-                MsgBox("This PLC Logger project can not be loaded due to total of OPC tag is more than " & CStr(100) & " !" _
-                        & vbCrLf & vbCrLf & "PLC Logger (Professional Edition) can monitor up to " & CStr(100) _
+                MsgBox("This PLC Logger project can not be loaded due to total of OPC tag is more than " & CStr(MAX_OPC_TAG_PRO) & " !" _
+                        & vbCrLf & vbCrLf & "PLC Logger (Professional Edition) can monitor up to " & CStr(MAX_OPC_TAG_PRO) _
                         & " OPC tags only. Please contact Brightline Software for assistance.", MsgBoxStyle.Exclamation, "Lite Edition - OPC tags error")
                 Exit Sub
             End If
@@ -1208,7 +1208,7 @@ L0:
 
 
         ' 10 MB is the smallest accepted minimum. Returns 1 when valid and 0 otherwise.
-        If minDiskLim < 10 Then
+        If minDiskLim < MINDISK_STOPLOGGER Then
             ret = 0
         End If
 
@@ -1262,7 +1262,7 @@ L0:
                 If ret <> 1 Then
                     MsgBox("Failed to write the minimun disk space warning parameters in the configuration file !" _
                             & vbCrLf & vbCrLf & _
-                            "Note: Minimun disk space warning limit is " & CStr(10) & " MBytes.", MsgBoxStyle.Exclamation, "PLC Logger error")
+                            "Note: Minimun disk space warning limit is " & CStr(MINDISK_STOPLOGGER) & " MBytes.", MsgBoxStyle.Exclamation, "PLC Logger error")
                     Exit Sub
                 Else
                     mFolder = txtFolder.Text
@@ -1373,11 +1373,11 @@ L0:
 
                 ' Values of 10 or less are raised to 10, and mDiskMin is set to 10 even when
                 ' RefreshPara is False. Larger values are rounded by CLng, so 10.6 becomes 11.
-                If CDbl(Configdata(0)) > 10 Then
+                If CDbl(Configdata(0)) > MINDISK_STOPLOGGER Then
                     txtHD.Text = CStr(CLng(Configdata(0)))
                 Else
-                    txtHD.Text = CStr(CLng(10))
-                    mDiskMin = 10
+                    txtHD.Text = CStr(MINDISK_STOPLOGGER)
+                    mDiskMin = MINDISK_STOPLOGGER
                 End If
                 If RefreshPara = True Then
                     mDiskMin = CLng(txtHD.Text)
@@ -1540,7 +1540,7 @@ L0:
             Exit Sub
         End If
 
-        If CInt(txtHD.Text) < 10 Then
+        If CInt(txtHD.Text) < MINDISK_STOPLOGGER Then
             txtHD.BackColor = Color.LightGreen
         Else
             txtHD.BackColor = Color.White

@@ -39,7 +39,7 @@ Module Mod_OPC_Client
     ''' </summary>
     Public mFolder As String = Application.StartupPath & "\" & "CSVLog"
     Public mSQL_Folder As String = Application.StartupPath & "\" & "SQLLog"
-    Public mDiskMin As Long = 10
+    Public mDiskMin As Long = MINDISK_STOPLOGGER
     Public mDiskMinActive As Boolean = False
     Public mCurrDiskSpace As String
     Public LicType As Integer = Nothing

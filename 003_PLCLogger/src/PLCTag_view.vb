@@ -391,8 +391,8 @@ L0:     TagName = ""
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
         OPCMemoryHnd.ArrayMax = Loggermain.mTagDim
-        OPCMemoryHnd.ConnectionMax = 1
-        OPCMemoryHnd.GroupMax = 1
+        OPCMemoryHnd.ConnectionMax = MAX_OPCSERVER_CONNECTION
+        OPCMemoryHnd.GroupMax = MAX_OPC_GROUP
         If OPCMemoryHnd.OPC_TagDefine(0) Then
             ' Array initialisation runs on a background thread so the constructor returns at once.
             ' Being a background thread, it does not keep the process alive after exit.
@@ -581,8 +581,8 @@ L0:     Return CONST_ERROR
         Dim objMemohd As New OPCArrayHandling
         Dim VReturn As Integer = 0
         objMemohd.ArrayMax = Loggermain.mTagDim
-        objMemohd.ConnectionMax = 1
-        objMemohd.GroupMax = 1
+        objMemohd.ConnectionMax = MAX_OPCSERVER_CONNECTION
+        objMemohd.GroupMax = MAX_OPC_GROUP
         If objMemohd.OPC_TagDefine(1) Then
             ' This runs synchronously here, unlike the background thread in New, so the memory is
             ' ready before the XML records are saved into it.

@@ -36,7 +36,7 @@ Public Class frmVersion
             lblLicInfo2.Text = "to Professional Edition."
 
             ' These tag counts are only display text here.
-            lblTagNo.Text = ("Total OPC tags: " & 100 & ".")
+            lblTagNo.Text = ("Total OPC tags: " & MAX_OPC_TAG_PRO & ".")
 
             lblMultiApp.Text = "Multiple instances :  Yes."
 
@@ -46,7 +46,7 @@ Public Class frmVersion
             lblLicInfo1.Text = ("Note: PLC Logger " & Application.ProductVersion & " (Lite Edition) is") 'This is a free licence...
             lblLicInfo2.Text = "a free software."
 
-            lblTagNo.Text = ("Total OPC tags: " & 10 & ".")
+            lblTagNo.Text = ("Total OPC tags: " & MAX_OPC_TAG_LITE & ".")
 
             lblMultiApp.Text = "Multiple instances :  No."
 
