@@ -63,18 +63,17 @@ err_Getsvr:
 
     Public Function Register_OPC_Items() As Integer
         On Error GoTo err_regOPC
-        Dim AddItem_success As Boolean = False
+        Dim AddItem_error As Boolean = False
 
         Register_OPC_Items = 0
         ConnectedGroup.OPCItems.DefaultIsActive = True
         ' mOPCItemCount is the next free slot, so after three Add_OPC_Item calls it is 4 and 3
         ' items are registered.
         ConnectedGroup.OPCItems.AddItems(mOPCItemCount - 1, OPCItemID, ClientHnd, ItemServerHnd, AddItemServerErrors)
-        Check_OPCItem_Add(mOPCItemCount - 1, ItemServerHnd, AddItem_success)
-        ' True here means at least one item reported a nonzero error.
-        If AddItem_success = True Then
+        Check_OPCItem_Add(mOPCItemCount - 1, ItemServerHnd, AddItem_error)
+        If AddItem_error = True Then
             RaiseEvent OPC_Item_Add_Error(AddItemServerErrors)
-            AddItem_success = False
+            AddItem_error = False
         End If
 
         Exit Function

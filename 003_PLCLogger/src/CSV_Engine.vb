@@ -77,11 +77,11 @@ Public Class CSV_Engine
     ''' failure stay in the file.
     ''' </summary>
     Public Function Data_Saving(ByVal NumItems As Integer, ByVal ClientHandles As Array, ByVal ItemValues As Array, ByVal Qualities As Array, ByVal TimeStamps As Array) As Integer
-        Dim rtStr As Integer = 0
+        Dim rtVal As Integer = 0
         Dim SaveError As Boolean = False
 
         If Not File.Exists(mCSVFile) Then
-            Return rtStr
+            Return rtVal
         End If
         SyncLock mCSVFile
             ' The arrays are read from index 1 to NumItems, so they must be 1-based and hold at
@@ -99,11 +99,11 @@ Public Class CSV_Engine
                 End If
             Next
             If Not SaveError Then
-                rtStr = 1
+                rtVal = 1
             End If
         End SyncLock
 
-        Return rtStr
+        Return rtVal
     End Function
 
     ''' <summary>
@@ -111,7 +111,7 @@ Public Class CSV_Engine
     ''' moving are not caught here.
     ''' </summary>
     Public Function ExportCSV(ByVal SourceFolder As String, ByVal DestFolder As String) As Integer
-        Dim rtStr As Integer = 0
+        Dim rtVal As Integer = 0
 
         Dim existFiles As String
         Dim tmpName As String
@@ -141,9 +141,9 @@ Public Class CSV_Engine
                 ' Move the files.
                 File.Move(existFiles, tmpName)
             Next
-            rtStr = 1
+            rtVal = 1
         End If
-endDP:  Return rtStr
+endDP:  Return rtVal
     End Function
 
     ''' <summary>

@@ -20,24 +20,24 @@ Public Class CallProcess
     ''' </summary>
     Private Function CheckApp() As Integer
         Dim RunProcess() As Process
-        Dim rtStr As Integer = 0
+        Dim rtVal As Integer = 0
         Dim processName As String = My.Application.Info.ProductName
 
         RunProcess = Process.GetProcessesByName(processName)
         If RunProcess.Length > 1 Then
-            rtStr = 1
+            rtVal = 1
         End If
-        Return rtStr
+        Return rtVal
     End Function
 
     'Note: use this sub to start other program
     Public Function RunApp() As Integer
         ' Returns -2 when the program file is missing and 1 once the start call returns.
-        Dim rtStr As Integer = 0
+        Dim rtVal As Integer = 0
         Dim mystartinfo As ProcessStartInfo
 
         If Not IO.File.Exists(mfile) Then
-            rtStr = -2
+            rtVal = -2
         Else
 
             mystartinfo = New ProcessStartInfo(mfile, mArg)
@@ -53,9 +53,9 @@ Public Class CallProcess
             End If
             Process.Start(mystartinfo)
             mystartinfo = Nothing
-            rtStr = 1
+            rtVal = 1
         End If
-        Return rtStr
+        Return rtVal
     End Function
 
 End Class

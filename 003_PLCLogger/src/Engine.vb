@@ -13,7 +13,7 @@ Public Class Engine
     Private mOPCNode As String
     Private mOPCConnect As Boolean = False
 
-    'Both mGrpCount and mOPCItemCount start from 1 !
+    'Both mGrpCounter and mOPCItemCount start from 1 !
     Public Structure GroupStack
         Dim GrpName As String
         Dim GrpActive As Boolean

@@ -43,7 +43,7 @@ Partial Class Loggermain
         Me.mnuAbout = New System.Windows.Forms.ToolStripMenuItem
         Me.mnuSoftware = New System.Windows.Forms.ToolStripMenuItem
         Me.ToolStripMenuItem4 = New System.Windows.Forms.ToolStripSeparator
-        Me.mnuVersion = New System.Windows.Forms.ToolStripMenuItem
+        Me.mnuLicAgree = New System.Windows.Forms.ToolStripMenuItem
         Me.ToolStripSeparator7 = New System.Windows.Forms.ToolStripSeparator
         Me.mnuWebsite = New System.Windows.Forms.ToolStripMenuItem
         Me.mnuUpdates = New System.Windows.Forms.ToolStripMenuItem
@@ -80,7 +80,7 @@ Partial Class Loggermain
         Me.HelpToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem
         Me.UserManualToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem
         Me.ToolStripSeparator8 = New System.Windows.Forms.ToolStripSeparator
-        Me.mnuIConExit = New System.Windows.Forms.ToolStripMenuItem
+        Me.mnuIconExit = New System.Windows.Forms.ToolStripMenuItem
         Me.treeXML = New System.Windows.Forms.TreeView
         Me.lblConfig = New System.Windows.Forms.Label
         Me.grpFolder = New System.Windows.Forms.GroupBox
@@ -230,7 +230,7 @@ Partial Class Loggermain
         '
         'mnuAbout
         '
-        Me.mnuAbout.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuSoftware, Me.ToolStripMenuItem4, Me.mnuVersion, Me.ToolStripSeparator7, Me.mnuWebsite, Me.mnuUpdates, Me.ToolStripSeparator12, Me.mnuEmail, Me.ToolStripSeparator9, Me.mnuSerial})
+        Me.mnuAbout.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuSoftware, Me.ToolStripMenuItem4, Me.mnuLicAgree, Me.ToolStripSeparator7, Me.mnuWebsite, Me.mnuUpdates, Me.ToolStripSeparator12, Me.mnuEmail, Me.ToolStripSeparator9, Me.mnuSerial})
         Me.mnuAbout.Name = "mnuAbout"
         Me.mnuAbout.Size = New System.Drawing.Size(48, 20)
         Me.mnuAbout.Text = "About"
@@ -247,11 +247,11 @@ Partial Class Loggermain
         Me.ToolStripMenuItem4.Name = "ToolStripMenuItem4"
         Me.ToolStripMenuItem4.Size = New System.Drawing.Size(182, 6)
         '
-        'mnuVersion
+        'mnuLicAgree
         '
-        Me.mnuVersion.Name = "mnuVersion"
-        Me.mnuVersion.Size = New System.Drawing.Size(185, 22)
-        Me.mnuVersion.Text = "License agreement"
+        Me.mnuLicAgree.Name = "mnuLicAgree"
+        Me.mnuLicAgree.Size = New System.Drawing.Size(185, 22)
+        Me.mnuLicAgree.Text = "License agreement"
         '
         'ToolStripSeparator7
         '
@@ -340,7 +340,7 @@ Partial Class Loggermain
         '
         'mnuIcon
         '
-        Me.mnuIcon.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuShowMain, Me.ToolStripSeparator6, Me.mnuAction, Me.ToolStripSeparator2, Me.mnuIconAbout, Me.ToolStripSeparator11, Me.HelpToolStripMenuItem1, Me.ToolStripSeparator8, Me.mnuIConExit})
+        Me.mnuIcon.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuShowMain, Me.ToolStripSeparator6, Me.mnuAction, Me.ToolStripSeparator2, Me.mnuIconAbout, Me.ToolStripSeparator11, Me.HelpToolStripMenuItem1, Me.ToolStripSeparator8, Me.mnuIconExit})
         Me.mnuIcon.Name = "mnuIcon"
         Me.mnuIcon.Size = New System.Drawing.Size(149, 138)
         '
@@ -476,11 +476,11 @@ Partial Class Loggermain
         Me.ToolStripSeparator8.Name = "ToolStripSeparator8"
         Me.ToolStripSeparator8.Size = New System.Drawing.Size(145, 6)
         '
-        'mnuIConExit
+        'mnuIconExit
         '
-        Me.mnuIConExit.Name = "mnuIConExit"
-        Me.mnuIConExit.Size = New System.Drawing.Size(148, 22)
-        Me.mnuIConExit.Text = "Exit"
+        Me.mnuIconExit.Name = "mnuIconExit"
+        Me.mnuIconExit.Size = New System.Drawing.Size(148, 22)
+        Me.mnuIconExit.Text = "Exit"
         '
         'treeXML
         '
@@ -825,7 +825,7 @@ Partial Class Loggermain
     Friend WithEvents ToolStripMenuItem3 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents mnuDatabase As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripMenuItem4 As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents mnuVersion As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuLicAgree As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents tmrLog As System.Windows.Forms.Timer
     Friend WithEvents mnuSaveAs As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
@@ -874,7 +874,7 @@ Partial Class Loggermain
     Friend WithEvents Label4 As System.Windows.Forms.Label
     Friend WithEvents lblDiskSpace As System.Windows.Forms.Label
     Friend WithEvents fldBrowser As System.Windows.Forms.FolderBrowserDialog
-    Friend WithEvents mnuIConExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuIconExit As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripSeparator11 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents grpMode As System.Windows.Forms.GroupBox
     Friend WithEvents rdInterval As System.Windows.Forms.RadioButton

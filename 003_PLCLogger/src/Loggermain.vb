@@ -129,7 +129,7 @@ Public Class Loggermain
 
         On Error GoTo L0
 
-        Dim mConnectOK As Boolean = False
+        Dim mAddGroupFailed As Boolean = False
         Dim ret As Boolean = False
         Dim ServerHnd As Integer, i As Integer
 
@@ -163,10 +163,10 @@ Public Class Loggermain
                     OPCGroupConn(ii).DeadBand, _
                     OPCGroupConn(ii).Active, "")
 
-                ' A failed AddGroup sets mConnectOK and stops adding groups. Items are still
+                ' A failed AddGroup sets mAddGroupFailed and stops adding groups. Items are still
                 ' registered, but the function then returns 0.
                 If ret = False Then
-                    mConnectOK = True
+                    mAddGroupFailed = True
                     Exit For
                 End If
 
@@ -186,7 +186,7 @@ Public Class Loggermain
             Exit Function
         End If
 
-        If mConnectOK = True Then
+        If mAddGroupFailed = True Then
             Exit Function
         End If
 
@@ -1057,7 +1057,7 @@ L0:
         End If
     End Sub
 
-    Private Sub mnUStart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuStart.Click
+    Private Sub mnuStart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuStart.Click
         Confirm_startLog()
     End Sub
 
@@ -1477,7 +1477,7 @@ L0:
         Confirm_StopLog()
     End Sub
 
-    Private Sub mnuIConExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuIConExit.Click
+    Private Sub mnuIconExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuIconExit.Click
         Terminate_App()
     End Sub
 
@@ -1659,7 +1659,7 @@ L0:
     End Sub
 
 
-    Private Sub mnuVersion_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuVersion.Click
+    Private Sub mnuLicAgree_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuLicAgree.Click
         frmLicAgree.Show()
     End Sub
 

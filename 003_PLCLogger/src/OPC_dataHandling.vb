@@ -3,7 +3,7 @@ Public Class OPC_dataHandling
     Private mNumItem As Integer = Nothing
     Private mClientHnd, mItemVal, mQualities, mTimeStamps As Array
     Private mChangeArray() As Integer
-    Public Event OPCDataHndling_Error(ByVal ErrorCode As Integer)
+    Public Event OPCDataHandling_Error(ByVal ErrorCode As Integer)
     Public Event OPCDataHandling_Transfer(ByVal number_transfer As Integer, ByVal ClientIndex() As Integer)
 
     Public WriteOnly Property ClientHND() As Array

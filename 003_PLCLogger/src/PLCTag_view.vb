@@ -213,13 +213,13 @@ L0:     MsgBox("Failed to remove the OPC group !" & vbCrLf & vbCrLf & Err.Descri
         Dim i As Integer
         ' If browsing fails, sTags stays unallocated and UBound raises an error. The handler
         ' swallows it and the tree is left empty.
-        Show_OPCBrowswerSub("", sTags, mRetType, 1)
+        Show_OPCBrowserSub("", sTags, mRetType, 1)
         For i = 1 To UBound(sTags)
             treeTag.Nodes.Add(sTags(i))
         Next
 L0:
     End Sub
-    Public Sub Show_OPCBrowswerSub(ByVal mTagId As String, ByRef mTagOPCRet() As String, ByRef retType As Integer, Optional ByVal mMode As Integer = 0)
+    Public Sub Show_OPCBrowserSub(ByVal mTagId As String, ByRef mTagOPCRet() As String, ByRef retType As Integer, Optional ByVal mMode As Integer = 0)
         On Error GoTo L0
         If mMode = 0 Then
             ' In mode 0 the browser steps down the given path. Mode 1 stays at the root to list
@@ -268,7 +268,7 @@ L0:
         ' it to dots, e.g. "Dev1\Area" becomes "Dev1.Area".
         mTagFullpath = objNode.FullPath.Replace("\", ".")
         lstTagId.Items.Clear()
-        Show_OPCBrowswerSub(mTagFullpath, mRetData, mRettype, 0)
+        Show_OPCBrowserSub(mTagFullpath, mRetData, mRettype, 0)
         If mRettype = 1 Then
             lstTagId.Items.Clear()
         End If
@@ -396,9 +396,9 @@ L0:     TagName = ""
         If OPCMemoryHnd.OPC_TagDefine(0) Then
             ' Array initialisation runs on a background thread so the constructor returns at once.
             ' Being a background thread, it does not keep the process alive after exit.
-            Dim fgh As New System.Threading.Thread(AddressOf OPCMemoryHnd.Init_ArrayVal)
-            fgh.IsBackground = True
-            fgh.Start()
+            Dim initThread As New System.Threading.Thread(AddressOf OPCMemoryHnd.Init_ArrayVal)
+            initThread.IsBackground = True
+            initThread.Start()
         Else
             Me.Close()
             MsgBox("Failed to initialise logger memory !", MsgBoxStyle.Critical, "PLC logger error")
@@ -483,10 +483,10 @@ L0:     TagName = ""
             OPCServerConn(0) = OPCServerTemp(0)
             OPCGroupConn(0) = OPCGroupTemp(0)
             OPCTagConn(0) = OPCTagTemp(0)
-            Dim int As MsgBoxResult
+            Dim mResult As MsgBoxResult
             Beep()
-            int = MsgBox("Do you want to overwrite current PLC logger project now ?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Overwrite project file")
-            If int = MsgBoxResult.Yes Then  ' Overwrite the xml 
+            mResult = MsgBox("Do you want to overwrite current PLC logger project now ?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Overwrite project file")
+            If mResult = MsgBoxResult.Yes Then  ' Overwrite the xml 
                 ' The project is overwritten only if it still exists. It is deleted first because
                 ' File.Copy without the overwrite flag throws when the target exists.
                 If IO.File.Exists(Loggermain.mCurrProject) Then

@@ -5,8 +5,8 @@ Public Class clsDisk
     Dim mLowLimit As Long
     Dim mDiskName As String
 
-    Event DiskSpace_Low(ByVal currDiskSapce As String)
-    Event DiskSpace(ByVal currDiskSapce As String)
+    Event DiskSpace_Low(ByVal currDiskSpace As String)
+    Event DiskSpace(ByVal currDiskSpace As String)
 
     Public Property DiskLowLimit() As Long
         Get
@@ -77,17 +77,17 @@ Public Class clsDisk
 
     'Note:Return -> 0: no disk, 1: work normally
     Public Function Check_Low_Space() As Integer
-        Dim rtStr As Integer = 0
+        Dim rtVal As Integer = 0
 
-        Dim currDisckSpace As String = GetFreeDiskSpace()
+        Dim currDiskSpace As String = GetFreeDiskSpace()
         ' The negative error codes "-1" and "-3" skip the low-space check and return 0.
-        If CLng(currDisckSpace) >= 0 Then
-            If CLng(currDisckSpace) <= mLowLimit Then
-                RaiseEvent DiskSpace_Low(currDisckSpace)
+        If CLng(currDiskSpace) >= 0 Then
+            If CLng(currDiskSpace) <= mLowLimit Then
+                RaiseEvent DiskSpace_Low(currDiskSpace)
             End If
-            rtStr = 1
+            rtVal = 1
         End If
 
-        Return rtStr
+        Return rtVal
     End Function
 End Class

@@ -368,7 +368,7 @@ Public Class PLCLoggerTests
                    Assert.Equal({"(Lite Edition)", "a free software.", "Total OPC tags: 10."}, {version.lblSoftEdition.Text, version.lblLicInfo2.Text, version.lblTagNo.Text})
                    version.Close()
 
-                   main.mnuVersion.PerformClick()
+                   main.mnuLicAgree.PerformClick()
                    Assert.Equal(File.ReadAllText(App.InFolder("license.txt")), PLC_Logger.My.MyProject.Forms.frmLicAgree.txtLic.Text)
                    PLC_Logger.My.MyProject.Forms.frmLicAgree.Close()
 
