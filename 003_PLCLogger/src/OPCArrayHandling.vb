@@ -556,7 +556,7 @@ M_Error:
         RaiseEvent Array_Save_OPCTag_Busy(-1)
         Return mErrorCode
     End Function
-    Private Function SaveOPC_By_Array(Optional ByVal mMemType1 As Integer = 0) As Integer
+    Private Function SaveOPC_By_Array(Optional ByVal mMemType As Integer = 0) As Integer
         Dim miLoop1 As Integer
         Dim mErrorCode As Integer = 0
         On Error GoTo M_Error
@@ -571,9 +571,9 @@ M_Error:
         ' Nothing is cleared first, so slots past the array's length keep their previous names.
         ' Too many elements end in M_Error, with the entries already written kept.
         For miLoop1 = 0 To mOPCArray.Length - 1
-            If mMemType1 = 0 Then
+            If mMemType = 0 Then
                 OPCTagConn(mCurrentGrpIndex).Name(miLoop1) = mOPCArray(miLoop1)
-            ElseIf mMemType1 = 1 Then
+            ElseIf mMemType = 1 Then
                 OPCTagTemp(mCurrentGrpIndex).Name(miLoop1) = mOPCArray(miLoop1)
             End If
         Next miLoop1
